@@ -674,7 +674,7 @@ Public Class Main
     Private Sub Main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim strVersion As String
 
-        strVersion = Common.get_ProgVersion(False)
+        strVersion = Common.ProgVersion(False)
 
         Me.Text = "ProcessMan v" & strVersion
 
@@ -734,7 +734,8 @@ Public Class Main
     Private Sub Main_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         On Error Resume Next
         ' Minimising here makes Main_Resize hide the form, so the program starts in the tray only.
-        If My.Settings.AlwaysMinimise = True Then Me.WindowState = FormWindowState.Minimized
+        ' The run-at-startup task starts the program with -min.
+        If My.Settings.AlwaysMinimise = True OrElse My.Application.CommandLineArgs.Contains("-min") Then Me.WindowState = FormWindowState.Minimized
     End Sub
 
     Private Sub Main_SizeChanged(sender As Object, e As EventArgs) Handles MyBase.SizeChanged

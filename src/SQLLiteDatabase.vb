@@ -1,3 +1,4 @@
+Option Infer Off
 Imports System.Data.SQLite
 Imports System.IO
 

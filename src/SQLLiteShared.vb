@@ -614,7 +614,7 @@ Module SQLLiteShared
 
         Try
 
-            dbPath = ProperPath(gblDefaultPath)
+            dbPath = PMDB.properPath(gblDefaultPath)
             ' dbPath is joined to the file name without adding a separator, so it relies on
             ' ProperPath returning a path that ends in one.
             dbFilePath = dbPath & gblDefaultDatabaseFileName
@@ -710,7 +710,7 @@ Module SQLLiteShared
 
         ' Personal is the user's Documents folder. The program's title becomes the folder name
         ' under it.
-        gblDefaultPath = ProperPath(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)) & My.Application.Info.Title
+        gblDefaultPath = PMDB.properPath(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)) & My.Application.Info.Title
 
         'See if default storage directories need to be created, create them
         If Directory.Exists(gblDefaultPath) = False Then
