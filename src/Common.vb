@@ -3,13 +3,13 @@ Imports System.IO
 Module Common
 
     ''' <summary>
-    ''' The program's version from the assembly information. False gives all four parts
+    ''' The program's version from its own assembly information. False gives all four parts
     ''' (major.minor.build.revision), the form stored in the Database table; True gives only
     ''' major.minor.
     ''' </summary>
     Public ReadOnly Property ProgVersion(ByVal bolShortVersion As Boolean) As String
         Get
-            With My.Application.Info.Version
+            With GetType(Common).Assembly.GetName().Version
                 If bolShortVersion Then Return .Major & "." & .Minor
                 Return .Major & "." & .Minor & "." & .Build & "." & .Revision
             End With

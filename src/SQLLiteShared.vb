@@ -39,7 +39,7 @@ Module SQLLiteShared
                     ' holds more than one row.
                     Case "-1"
                         If Not autoBackupCreated Then
-                            PMDB.Backup()
+                            PMDB.Backup(True)
                             autoBackupCreated = True
                         End If
 
@@ -91,7 +91,7 @@ Module SQLLiteShared
                     Case "1.2.0.1"
 
                         If Not autoBackupCreated Then
-                            PMDB.Backup()
+                            PMDB.Backup(True)
                             autoBackupCreated = True
                         End If
 
@@ -130,7 +130,7 @@ Module SQLLiteShared
                     Case "1.4.0.0"
 
                         If Not autoBackupCreated Then
-                            PMDB.Backup()
+                            PMDB.Backup(True)
                             autoBackupCreated = True
                         End If
 
@@ -256,7 +256,7 @@ Module SQLLiteShared
                     Case "2.0.0.0"
 
                         If Not autoBackupCreated Then
-                            PMDB.Backup()
+                            PMDB.Backup(True)
                             autoBackupCreated = True
                         End If
 
@@ -308,7 +308,7 @@ Module SQLLiteShared
                     Case "2.1.0.0"
 
                         If Not autoBackupCreated Then
-                            PMDB.Backup()
+                            PMDB.Backup(True)
                             autoBackupCreated = True
                         End If
 
@@ -342,7 +342,7 @@ Module SQLLiteShared
                     Case "2.2.0.0"
 
                         If Not autoBackupCreated Then
-                            PMDB.Backup()
+                            PMDB.Backup(True)
                             autoBackupCreated = True
                         End If
 
@@ -394,7 +394,7 @@ Module SQLLiteShared
                     Case "2.3.0.0"
 
                         If Not autoBackupCreated Then
-                            PMDB.Backup()
+                            PMDB.Backup(True)
                             autoBackupCreated = True
                         End If
 
@@ -419,7 +419,7 @@ Module SQLLiteShared
                     Case "2.4.0.0", "2.5.0.0"
 
                         If Not autoBackupCreated Then
-                            PMDB.Backup()
+                            PMDB.Backup(True)
                             autoBackupCreated = True
                         End If
 
@@ -571,7 +571,7 @@ Module SQLLiteShared
             ElseIf theData.Tables("theData").Rows.Count > 1 Then
                 'Something wrong here
                 'Purge table
-                sqlString = "DELETE * FROM [Database]"
+                sqlString = "DELETE FROM [Database]"
                 ' After this purge, the "-1" that is returned sends upgradeDatabase through its
                 ' first step again.
                 Call PMDB.ExecuteSQL(sqlString, True)

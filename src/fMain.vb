@@ -46,7 +46,7 @@ End Class
 Module NICMonitor
 
     Public pc As New PerformanceCounterCategory("Network Interface")
-    Public instance As String
+    Public instance As String = ""
     Public bs As New PerformanceCounter("Network Interface", "Bytes Sent/sec", instance)
     Public br As New PerformanceCounter("Network Interface", "Bytes Received/sec", instance)
     Public bytesUL As Double = 0

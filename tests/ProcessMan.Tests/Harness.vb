@@ -26,6 +26,12 @@ Friend Module Harness
         Return CType(ctlUI.Invoke(f), T)
     End Function
 
+    ''' <summary>Queues a on the UI thread without waiting, for a step that opens a modal window.</summary>
+    Public Sub BeginUI(a As Action)
+        OnUI(Of Boolean)(Function() True)
+        ctlUI.BeginInvoke(a)
+    End Sub
+
     Public Sub OnUI(a As Action)
         OnUI(Of Boolean)(Function()
                              a()
@@ -79,6 +85,70 @@ Friend Module Harness
         thr.IsBackground = True
         thr.Start()
         Return thr
+    End Function
+
+    ''' <summary>
+    ''' Starts the program's main form on the UI thread once, as ProcessMan.exe -min does: the
+    ''' application's information is the program's, not the test runner's.
+    ''' </summary>
+    Public Function Main() As ProcessMan.Main
+        Return OnUI(Function()
+                        Dim app = ProcessMan.My.MyProject.Application
+                        If Not bolStarted Then
+                            bolStarted = True
+                            GetType(Microsoft.VisualBasic.ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(ProcessMan.Main).Assembly))
+                            GetType(Microsoft.VisualBasic.ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, New ObjectModel.ReadOnlyCollection(Of String)(New String() {"-min"}))
+                            Dim frm As ProcessMan.Main = ProcessMan.My.MyProject.Forms.Main
+                            AddHandler frm.Shown, Sub() StateWhenShown = frm.WindowState
+                            frm.Show()
+                        End If
+                        Return ProcessMan.My.MyProject.Forms.Main
+                    End Function)
+    End Function
+
+    Private bolStarted As Boolean
+    Public StateWhenShown As FormWindowState
+
+    ''' <summary>The open form of type T, once it is shown.</summary>
+    Public Function OpenForm(Of T As Form)() As T
+        Dim frm As T = Nothing
+        WaitFor(Function()
+                    frm = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
+                    Return frm IsNot Nothing
+                End Function)
+        Return frm
+    End Function
+
+    Public Function Query(strDb As String, strSQL As String) As DataTable
+        Using con As New SQLiteConnection("Data Source=" & strDb)
+            con.Open()
+            Dim dt As New DataTable
+            Using adapter As New SQLiteDataAdapter(strSQL, con)
+                adapter.Fill(dt)
+            End Using
+            Return dt
+        End Using
+    End Function
+
+    ''' <summary>Starts ProcessMan.exe with its own HOME until cond holds, then stops it.</summary>
+    Public Sub RunProgram(strHome As String, cond As Func(Of Boolean))
+        Dim psi As New ProcessStartInfo("mono", """" & GetType(ProcessMan.Main).Assembly.Location & """") With {.UseShellExecute = False}
+        psi.EnvironmentVariables("HOME") = strHome
+        Using proc As Process = Process.Start(psi)
+            Dim dtEnd As Date = Now.AddSeconds(60)
+            Do Until Now > dtEnd OrElse cond()
+                Thread.Sleep(250)
+            Loop
+            Thread.Sleep(1000)
+            proc.Kill()
+            proc.WaitForExit()
+        End Using
+    End Sub
+
+    Public Function NewHome() As String
+        Dim strHome As String = Path.Combine(Path.GetTempPath(), "pm-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(strHome, "ProcessMan"))
+        Return strHome
     End Function
 
     Private Function FindButton(ctl As Control, strText As String) As Button

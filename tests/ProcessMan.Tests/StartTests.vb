@@ -1,38 +1,12 @@
 Public Class StartTests
 
-    Private Shared Function Query(strDb As String, strSQL As String) As DataTable
-        Using con As New SQLiteConnection("Data Source=" & strDb)
-            con.Open()
-            Dim dt As New DataTable
-            Using adapter As New SQLiteDataAdapter(strSQL, con)
-                adapter.Fill(dt)
-            End Using
-            Return dt
-        End Using
-    End Function
-
-    ''' <summary>Starts ProcessMan.exe with its own HOME until its database is ready.</summary>
-    Private Shared Sub StartProgram(strHome As String, cond As Func(Of Boolean))
-        Dim psi As New ProcessStartInfo("mono", """" & GetType(ProcessMan.Main).Assembly.Location & """") With {.UseShellExecute = False}
-        psi.EnvironmentVariables("HOME") = strHome
-        Using proc As Process = Process.Start(psi)
-            Dim dtEnd As Date = Now.AddSeconds(60)
-            Do Until Now > dtEnd OrElse cond()
-                Thread.Sleep(250)
-            Loop
-            Thread.Sleep(1000)
-            proc.Kill()
-            proc.WaitForExit()
-        End Using
-    End Sub
-
     <Fact>
     Public Sub FirstStartCreatesTheDatabaseAndLaterStartsReuseIt()
-        Dim strHome As String = Path.Combine(Path.GetTempPath(), "pm-start-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(strHome)
+        Dim strHome As String = NewHome()
+        Directory.Delete(Path.Combine(strHome, "ProcessMan"))
         Dim strDb As String = Path.Combine(strHome, "ProcessMan", "Data.db")
 
-        StartProgram(strHome, Function() File.Exists(strDb) AndAlso Query(strDb, "SELECT * FROM sqlite_master WHERE name='Tasks'").Rows.Count = 1 AndAlso Query(strDb, "SELECT * FROM Tasks").Rows.Count = 3)
+        RunProgram(strHome, Function() File.Exists(strDb) AndAlso Query(strDb, "SELECT * FROM sqlite_master WHERE name='Tasks'").Rows.Count = 1 AndAlso Query(strDb, "SELECT * FROM Tasks").Rows.Count = 3)
 
         Dim tables = Query(strDb, "SELECT name FROM sqlite_master WHERE type='table' ORDER BY name").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList()
         Assert.Equal({"Database", "Processes", "ScheduledTasks", "Tasks"}, tables)
@@ -44,9 +18,44 @@ Public Class StartTests
 
         ' A second start opens the same file: it resets the status of the program kept there.
         Query(strDb, "INSERT INTO Processes (ID, Name, Path, Status) VALUES (1, 'kept', '/nowhere', 'old')")
-        StartProgram(strHome, Function() CStr(Query(strDb, "SELECT Status FROM Processes").Rows(0)(0)) <> "old")
+        RunProgram(strHome, Function() CStr(Query(strDb, "SELECT Status FROM Processes").Rows(0)(0)) <> "old")
         Assert.Equal("kept", CStr(Query(strDb, "SELECT Name FROM Processes").Rows(0)(0)))
         Assert.Equal(1, Query(strDb, "SELECT * FROM [Database]").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub StartedWithMinTheWindowIsMinimisedToTheTray()
+        Dim frm As ProcessMan.Main = Harness.Main()
+        ' Mono leaves the window mapped and reads its state back from X later, so the state is
+        ' taken right after the form's own Shown handler.
+        Assert.Equal(FormWindowState.Minimized, StateWhenShown)
+        Assert.True(OnUI(Function() frm.sysTray.Visible))
+    End Sub
+
+    <Fact>
+    Public Sub AMissingSetDatabaseIsCreatedWhenTheUserAgrees()
+        Harness.Main()
+        Dim strHome As String = NewHome()
+        Dim oldDb As ProcessMan.PMData = ProcessMan.SQLLiteShared.PMDB
+        Dim strOldSetting As String = ProcessMan.My.Settings.Database
+        Dim strOldPath As String = ProcessMan.SQLLiteShared.gblDefaultPath
+        Dim prompts As New List(Of String)
+        Try
+            ProcessMan.SQLLiteShared.PMDB = New ProcessMan.PMData()
+            ProcessMan.SQLLiteShared.gblDefaultPath = Path.Combine(strHome, "ProcessMan")
+            ProcessMan.My.Settings.Database = Path.Combine(strHome, "gone.db")
+            Answer("Yes", prompts)
+            Assert.True(OnUI(Function() ProcessMan.SQLLiteShared.appConnectToDatabase()))
+            Assert.Contains("gone.db' could not be found", prompts.Single())
+            Dim strDb As String = Path.Combine(strHome, "ProcessMan", "Data.db")
+            Assert.Equal(strDb, ProcessMan.My.Settings.Database.Replace("\", "/"))
+            Assert.Equal(3, Query(strDb, "SELECT * FROM Tasks").Rows.Count)
+        Finally
+            ProcessMan.SQLLiteShared.PMDB.DisconnectFromDatabase(False)
+            ProcessMan.SQLLiteShared.PMDB = oldDb
+            ProcessMan.SQLLiteShared.gblDefaultPath = strOldPath
+            ProcessMan.My.Settings.Database = strOldSetting
+        End Try
     End Sub
 
 End Class
