@@ -114,11 +114,12 @@ Module TaskScheduler
         Try
             strParams = "/delete /tn """ & strName & """ /f"
 
+            ' The create calls run this first, so it must finish before they add the task again.
             Process.Start(New ProcessStartInfo() With {
                 .UseShellExecute = False,
                 .CreateNoWindow = True,
                 .FileName = strTaskExec,
-                .Arguments = strParams})
+                .Arguments = strParams}).WaitForExit()
         Catch ex As Exception
             MsgBox("Error removing task: " & ex.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)
         End Try

@@ -5,7 +5,8 @@ Imports System.Net.Sockets
 Module UpdateChecker
 
     Public LatestVersionURL As String = "https://downloads.example/files/ProcessManSetup.zip"
-    Public LatestVersionInfoURL As String = "https://downloads.example/files/processman.txt"
+    ' ProcessMan.exe.config holds this address (setting LatestVersionInfoURL).
+    Public LatestVersionInfoURL As String = My.Settings.LatestVersionInfoURL
     Public WebsiteVersion As String
     Public WebsiteUpgradeAvailable As Boolean
 

@@ -2,9 +2,11 @@ Public Class frmHelp
 
     Private Sub frmHelp_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         lblProgram.Text = My.Application.Info.ProductName & " v" & Common.ProgVersion(False)
+        lblUpdate.Text = "Checking for updates..."
+        butDownload.Enabled = False
 
-        ' The web request can take a while, so it runs on a worker thread; the button stays
-        ' disabled until an update is known to be available.
+        ' The web request can take a while, so it runs on a worker thread. The dialog is shown
+        ' again from the same instance, so each opening checks anew.
         If Not bgwUpdateCheck.IsBusy Then bgwUpdateCheck.RunWorkerAsync()
     End Sub
 

@@ -245,6 +245,15 @@ Namespace My
                 Me("UpgradeSettings") = value
             End Set
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://downloads.example/files/processman.txt")>  _
+        Public ReadOnly Property LatestVersionInfoURL() As String
+            Get
+                Return CType(Me("LatestVersionInfoURL"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

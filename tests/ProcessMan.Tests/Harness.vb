@@ -109,6 +109,17 @@ Friend Module Harness
     Private bolStarted As Boolean
     Public StateWhenShown As FormWindowState
 
+    ''' <summary>
+    ''' Clicks a dialog's button and waits until its modal loop has ended, so that the next
+    ''' dialog does not open inside it.
+    ''' </summary>
+    Public Sub Dismiss(frm As Form, btn As Button)
+        OnUI(Sub() btn.PerformClick())
+        Assert.True(WaitFor(Function() Not frm.Visible))
+        OnUI(Sub() Application.DoEvents())
+        Thread.Sleep(300)
+    End Sub
+
     ''' <summary>The open form of type T, once it is shown.</summary>
     Public Function OpenForm(Of T As Form)() As T
         Dim frm As T = Nothing
@@ -149,6 +160,35 @@ Friend Module Harness
         Dim strHome As String = Path.Combine(Path.GetTempPath(), "pm-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(strHome, "ProcessMan"))
         Return strHome
+    End Function
+
+    ''' <summary>Adds a program row as the program dialog saves it, and shows it in the list.</summary>
+    Public Function AddProgram(strName As String, strPath As String, Optional strMore As String = "") As Long
+        Dim frm As ProcessMan.Main = Main()
+        Return OnUI(Function()
+                        Dim lngID As Long = ProcessMan.SQLLiteShared.PMDB.GetNewProcessID
+                        ProcessMan.SQLLiteShared.PMDB.ExecuteSQL("INSERT INTO [Processes] ([ID], [Name], [Path], [Enabled], [Commands], [WindowTitle]) VALUES (" & lngID & ", '" & strName & "', '" & strPath & "', 1, '', '')")
+                        If strMore <> "" Then ProcessMan.SQLLiteShared.PMDB.ExecuteSQL("UPDATE [Processes] SET " & strMore & " WHERE [ID]=" & lngID)
+                        frm.LoadProcessDataIntoListView()
+                        Return lngID
+                    End Function)
+    End Function
+
+    ''' <summary>Selects the program's row in the main list, as a click on it does.</summary>
+    Public Sub SelectProgram(lngID As Long)
+        Dim frm As ProcessMan.Main = Main()
+        OnUI(Sub()
+                 For Each itm As ListViewItem In frm.lstProcesses.Items
+                     itm.Selected = (CLng(itm.Tag) = lngID)
+                 Next
+             End Sub)
+    End Sub
+
+    ''' <summary>The lines a stand-in in stubs/ has recorded.</summary>
+    Public Function StubLog(strName As String) As String()
+        Dim strFile As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".stubs", strName & ".log")
+        If Not File.Exists(strFile) Then Return New String() {}
+        Return File.ReadAllLines(strFile)
     End Function
 
     Private Function FindButton(ctl As Control, strText As String) As Button

@@ -20,9 +20,8 @@ Public Class SettingsTests
                      frm.cboThreshholdTask.SelectedIndex = 2
                      frm.numThreshMaxSecs.Value = 500
                      frm.cboDoubleClickBehavior.SelectedIndex = 1
-                     frm.butOK.PerformClick()
                  End Sub)
-            Assert.True(WaitFor(Function() Not frm.Visible))
+            Dismiss(frm, frm.butOK)
             With ProcessMan.My.Settings
                 Assert.Equal(30, .AutoCheckSeconds)
                 Assert.Equal("lo", .NIC)

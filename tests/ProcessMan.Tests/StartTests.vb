@@ -40,6 +40,9 @@ Public Class StartTests
         Dim strOldSetting As String = ProcessMan.My.Settings.Database
         Dim strOldPath As String = ProcessMan.SQLLiteShared.gblDefaultPath
         Dim prompts As New List(Of String)
+        ' The checks use the database too, so they pause while another one is connected.
+        ProcessMan.My.Settings.AutoCheck = False
+        Assert.True(WaitFor(Function() Not Harness.Main().bgwProcessChecker.IsBusy AndAlso Not Harness.Main().bgwProcessSchedules.IsBusy))
         Try
             ProcessMan.SQLLiteShared.PMDB = New ProcessMan.PMData()
             ProcessMan.SQLLiteShared.gblDefaultPath = Path.Combine(strHome, "ProcessMan")
@@ -55,6 +58,7 @@ Public Class StartTests
             ProcessMan.SQLLiteShared.PMDB = oldDb
             ProcessMan.SQLLiteShared.gblDefaultPath = strOldPath
             ProcessMan.My.Settings.Database = strOldSetting
+            ProcessMan.My.Settings.AutoCheck = True
         End Try
     End Sub
 
