@@ -1105,6 +1105,8 @@ Public Class Main
     End Sub
 
     Private Sub bgwCloseOnClose_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles bgwCloseOnClose.RunWorkerCompleted
+        ' Mono ignores Close on a disabled form, and FormClosing disabled it for the close tasks.
+        Me.Enabled = True
         Me.Close()
     End Sub
 

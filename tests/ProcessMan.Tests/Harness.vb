@@ -62,7 +62,7 @@ Friend Module Harness
     ''' Clicks the button captioned strButton on the next modal window (a message box or dialog)
     ''' that opens, and returns the window's text as it was seen. Runs beside the UI thread.
     ''' </summary>
-    Public Function Answer(strButton As String, Optional found As List(Of String) = Nothing) As Thread
+    Public Function Answer(strButton As String, Optional found As List(Of String) = Nothing, Optional strFileName As String = Nothing) As Thread
         Dim thr As New Thread(Sub()
                                   Dim dtEnd As Date = Now.AddSeconds(20)
                                   Do While Now < dtEnd
@@ -74,6 +74,8 @@ Friend Module Harness
                                                                       Dim btn As Button = FindButton(frm, strButton)
                                                                       If btn Is Nothing Then Continue For
                                                                       If found IsNot Nothing Then found.Add(AllText(frm))
+                                                                      ' A file dialog takes the file's name in its editable combo box.
+                                                                      If strFileName IsNot Nothing Then SetFileName(frm, strFileName)
                                                                       btn.PerformClick()
                                                                       bolDone = True
                                                                       Exit For
@@ -98,11 +100,14 @@ Friend Module Harness
                             bolStarted = True
                             GetType(Microsoft.VisualBasic.ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(ProcessMan.Main).Assembly))
                             GetType(Microsoft.VisualBasic.ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, New ObjectModel.ReadOnlyCollection(Of String)(New String() {"-min"}))
-                            Dim frm As ProcessMan.Main = ProcessMan.My.MyProject.Forms.Main
+                        End If
+                        ' A closed main form is started again, as a new run of the program would be.
+                        Dim frm As ProcessMan.Main = ProcessMan.My.MyProject.Forms.Main
+                        If Not frm.Visible Then
                             AddHandler frm.Shown, Sub() StateWhenShown = frm.WindowState
                             frm.Show()
                         End If
-                        Return ProcessMan.My.MyProject.Forms.Main
+                        Return frm
                     End Function)
     End Function
 
@@ -120,6 +125,17 @@ Friend Module Harness
         Thread.Sleep(300)
     End Sub
 
+    ''' <summary>Opens the Settings dialog from the toolbar.</summary>
+    Public Function OpenSettings() As ProcessMan.Settings
+        Dim frmMain As ProcessMan.Main = Harness.Main()
+        BeginUI(Sub() frmMain.mnuMainSettings.PerformClick())
+        Dim frm As ProcessMan.Settings = OpenForm(Of ProcessMan.Settings)()
+        ' The dialog is shown again from the same form, so its box may still be enabled from the
+        ' last opening: the query's end tells that it has answered.
+        Assert.True(WaitFor(Function() frm.chkRunAtStartup.Enabled AndAlso Not frm.bgwTaskQuery.IsBusy))
+        Return frm
+    End Function
+
     ''' <summary>The open form of type T, once it is shown.</summary>
     Public Function OpenForm(Of T As Form)() As T
         Dim frm As T = Nothing
@@ -128,6 +144,13 @@ Friend Module Harness
                     Return frm IsNot Nothing
                 End Function)
         Return frm
+    End Function
+
+    ''' <summary>Reads from the program's own database connection.</summary>
+    Public Function Rows(strSQL As String) As DataTable
+        Dim ds As New DataSet
+        OnUI(Sub() ProcessMan.SQLLiteShared.PMDB.OpenRecordSet(ds, strSQL, "theData", False))
+        Return ds.Tables("theData")
     End Function
 
     Public Function Query(strDb As String, strSQL As String) As DataTable
@@ -184,12 +207,76 @@ Friend Module Harness
              End Sub)
     End Sub
 
+    ''' <summary>Removes every program and task, so a test starts from an empty list.</summary>
+    Public Sub ClearPrograms()
+        Dim frm As ProcessMan.Main = Main()
+        ProcessMan.My.Settings.AutoCheck = False
+        WaitIdle()
+        OnUI(Sub()
+                 ProcessMan.SQLLiteShared.PMDB.ExecuteSQL("DELETE FROM [ScheduledTasks]")
+                 ProcessMan.SQLLiteShared.PMDB.ExecuteSQL("DELETE FROM [Processes]")
+                 frm.ClearTrayContextMenu()
+                 frm.LoadProcessDataIntoListView()
+             End Sub)
+    End Sub
+
+    ''' <summary>Waits until the main form's checks and batches have finished.</summary>
+    Public Sub WaitIdle()
+        Dim frm As ProcessMan.Main = Main()
+        Assert.True(WaitFor(Function() Not (frm.bgwProcessChecker.IsBusy OrElse frm.bgwProcessSchedules.IsBusy OrElse frm.bgwBatchLaunchManual.IsBusy OrElse frm.bgwBatchCloseManual.IsBusy OrElse frm.bgwKillProcessManual.IsBusy), 60000))
+    End Sub
+
+    ''' <summary>
+    ''' A program to watch: a copy of /usr/bin/sleep (or /bin/bash) under its own name, so that
+    ''' matching its path finds no other process.
+    ''' </summary>
+    Public Function CopyProgram(strFrom As String) As String
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "pm-prog-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strDir)
+        Dim strPath As String = Path.Combine(strDir, Path.GetFileName(strFrom) & "-copy")
+        File.Copy(strFrom, strPath)
+        Process.Start("chmod", "+x """ & strPath & """").WaitForExit()
+        Return strPath
+    End Function
+
+    ''' <summary>
+    ''' A program that writes its folder and arguments to log.txt beside it each time it runs, then
+    ''' ends.
+    ''' </summary>
+    Public Function Recorder() As String
+        Dim strPath As String = Path.Combine(Path.GetDirectoryName(CopyProgram("/bin/true")), "recorder.sh")
+        File.WriteAllText(strPath, "#!/bin/sh" & vbLf & "echo ""$PWD $*"" >> ""$(dirname ""$0"")/log.txt""" & vbLf)
+        Process.Start("chmod", "+x """ & strPath & """").WaitForExit()
+        Return strPath
+    End Function
+
+    Public Function RecorderLog(strPath As String) As String()
+        Dim strLog As String = Path.Combine(Path.GetDirectoryName(strPath), "log.txt")
+        Return If(File.Exists(strLog), File.ReadAllLines(strLog), New String() {})
+    End Function
+
+    Public Function IsRunning(strPath As String) As Boolean
+        Return ProcessMan.ProcessManip.IsProcessRunning(strPath)
+    End Function
+
+    ''' <summary>Raises a protected On... event method of a control, as the user's action does.</summary>
+    Public Sub RaiseOn(ctl As Object, strMethod As String, e As EventArgs)
+        OnUI(Sub() ctl.GetType().GetMethod(strMethod, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(ctl, {e}))
+    End Sub
+
     ''' <summary>The lines a stand-in in stubs/ has recorded.</summary>
     Public Function StubLog(strName As String) As String()
         Dim strFile As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".stubs", strName & ".log")
         If Not File.Exists(strFile) Then Return New String() {}
         Return File.ReadAllLines(strFile)
     End Function
+
+    Private Sub SetFileName(ctl As Control, strFileName As String)
+        For Each child As Control In ctl.Controls
+            If TypeOf child Is ComboBox AndAlso CType(child, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then child.Text = strFileName
+            SetFileName(child, strFileName)
+        Next
+    End Sub
 
     Private Function FindButton(ctl As Control, strText As String) As Button
         For Each child As Control In ctl.Controls

@@ -6,15 +6,6 @@ Public Class HostTests
         Return If(File.Exists(strFile), File.ReadAllText(strFile).Trim(), Nothing)
     End Function
 
-    Private Shared Function OpenSettings() As ProcessMan.Settings
-        Dim frmMain As ProcessMan.Main = Harness.Main()
-        BeginUI(Sub() frmMain.mnuMainSettings.PerformClick())
-        Dim frm As ProcessMan.Settings = OpenForm(Of ProcessMan.Settings)()
-        ' The box is enabled once the task query has answered.
-        Assert.True(WaitFor(Function() frm.chkRunAtStartup.Enabled))
-        Return frm
-    End Function
-
     <Fact>
     Public Sub RunAtStartupCreatesFindsAndDeletesTheTask()
         Dim frm As ProcessMan.Settings = OpenSettings()

@@ -2,10 +2,8 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub TheDialogShowsTheSettingsAndOkSavesThem()
-        Dim frmMain As ProcessMan.Main = Harness.Main()
         Try
-            BeginUI(Sub() frmMain.mnuMainSettings.PerformClick())
-            Dim frm As ProcessMan.Settings = OpenForm(Of ProcessMan.Settings)()
+            Dim frm As ProcessMan.Settings = OpenSettings()
             OnUI(Sub()
                      Assert.Equal(ProcessMan.My.Settings.Database, frm.txtDatabase.Text)
                      Assert.Equal(CDec(ProcessMan.My.Settings.AutoCheckSeconds), frm.numCheckFrequency.Value)
