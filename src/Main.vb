@@ -733,9 +733,12 @@ Public Class Main
 
     Private Sub Main_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         On Error Resume Next
-        ' Minimising here makes Main_Resize hide the form, so the program starts in the tray only.
+        ' The form is minimised and hidden here, so the program starts in the tray only.
         ' The run-at-startup task starts the program with -min.
-        If My.Settings.AlwaysMinimise = True OrElse My.Application.CommandLineArgs.Contains("-min") Then Me.WindowState = FormWindowState.Minimized
+        If My.Settings.AlwaysMinimise = True OrElse My.Application.CommandLineArgs.Contains("-min") Then
+            Me.WindowState = FormWindowState.Minimized
+            Me.Hide()
+        End If
     End Sub
 
     Private Sub Main_SizeChanged(sender As Object, e As EventArgs) Handles MyBase.SizeChanged

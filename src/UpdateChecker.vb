@@ -24,6 +24,7 @@ Module UpdateChecker
             Dim wcGet As WebClient = New WebClient()
             Dim srStream As StreamReader = New StreamReader(wcGet.OpenRead(strGetURL))
             Dim strHomePage As String = Trim(srStream.ReadLine())
+            srStream.Close()
 
             Return strHomePage
 

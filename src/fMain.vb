@@ -111,7 +111,7 @@ Module NICMonitor
         Try
             Application.SetSuspendState(PowerState.Hibernate, True, True)
 
-            Main.Close()
+            Application.OpenForms("Main").BeginInvoke(New MethodInvoker(AddressOf Application.OpenForms("Main").Close))
         Catch ex As Exception
 
         End Try
@@ -121,7 +121,7 @@ Module NICMonitor
         Try
             Application.SetSuspendState(PowerState.Suspend, True, True)
 
-            Main.Close()
+            Application.OpenForms("Main").BeginInvoke(New MethodInvoker(AddressOf Application.OpenForms("Main").Close))
         Catch ex As Exception
 
         End Try
@@ -131,7 +131,7 @@ Module NICMonitor
         Try
             Process.Start("shutdown", "-s -t 00")
 
-            Main.Close()
+            Application.OpenForms("Main").BeginInvoke(New MethodInvoker(AddressOf Application.OpenForms("Main").Close))
         Catch ex As Exception
 
         End Try
@@ -141,7 +141,7 @@ Module NICMonitor
         Try
             Process.Start("shutdown", "-r -t 00")
 
-            Main.Close()
+            Application.OpenForms("Main").BeginInvoke(New MethodInvoker(AddressOf Application.OpenForms("Main").Close))
         Catch ex As Exception
 
         End Try
@@ -151,7 +151,7 @@ Module NICMonitor
         Try
             Process.Start("shutdown", "-l -t 00")
 
-            Main.Close()
+            Application.OpenForms("Main").BeginInvoke(New MethodInvoker(AddressOf Application.OpenForms("Main").Close))
         Catch ex As Exception
 
         End Try

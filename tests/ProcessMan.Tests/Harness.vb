@@ -101,10 +101,10 @@ Friend Module Harness
                             GetType(Microsoft.VisualBasic.ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(ProcessMan.Main).Assembly))
                             GetType(Microsoft.VisualBasic.ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, New ObjectModel.ReadOnlyCollection(Of String)(New String() {"-min"}))
                         End If
-                        ' A closed main form is started again, as a new run of the program would be.
+                        ' A closed main form is started again, as a new run of the program would be. A
+                        ' form that -min has hidden in the tray is still running.
                         Dim frm As ProcessMan.Main = ProcessMan.My.MyProject.Forms.Main
-                        If Not frm.Visible Then
-                            AddHandler frm.Shown, Sub() StateWhenShown = frm.WindowState
+                        If Not frm.IsHandleCreated Then
                             frm.Show()
                         End If
                         Return frm
@@ -112,7 +112,6 @@ Friend Module Harness
     End Function
 
     Private bolStarted As Boolean
-    Public StateWhenShown As FormWindowState
 
     ''' <summary>
     ''' Clicks a dialog's button and waits until its modal loop has ended, so that the next

@@ -23,8 +23,8 @@ Public Class HostTests
     End Sub
 
     <Fact>
-    Public Sub TheThresholdActionAsksTheHostOnlyWhenOneIsSet()
-        Harness.Main()
+    Public Sub TheThresholdActionAsksTheHostOnlyWhenOneIsSetThenCloses()
+        Dim frm As ProcessMan.Main = Harness.Main()
         Dim intBefore As Integer = StubLog("shutdown").Length
         Try
             With ProcessMan.My.Settings
@@ -35,8 +35,12 @@ Public Class HostTests
             End With
             Assert.True(WaitFor(Function() StubLog("shutdown").Length > intBefore))
             Assert.Equal("-s -t 00", StubLog("shutdown")(intBefore))
+            Assert.True(WaitFor(Function() frm.IsDisposed))
+            Assert.False(OnUI(Function() frm.Visible))
 
             ProcessMan.My.Settings.ThresholdAction = 0
+            OnUI(Sub() ProcessMan.SQLLiteShared.PMDB.DisconnectFromDatabase())
+            Harness.Main()
             Thread.Sleep(1500)
             intBefore = StubLog("shutdown").Length
             Thread.Sleep(4000)
@@ -100,6 +104,8 @@ Public Class HostTests
                                 End Function))
             Assert.Equal(Tuple.Create("A program update is available (2.7.0.0).", True), check("2.7.0.0"))
             Assert.Equal(Tuple.Create("You are running the latest version.", False), check("2.6.0.0"))
+            ' Each check lets its connection go, so a third in one run is answered too.
+            Assert.Equal(Tuple.Create("You are running a newer version than is currently available.", False), check("2.5.0.0"))
         Finally
             server.Kill()
             server.WaitForExit()

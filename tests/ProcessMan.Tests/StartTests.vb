@@ -24,11 +24,15 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub StartedWithMinTheWindowIsMinimisedToTheTray()
+    Public Sub StartedWithMinOnlyTheTrayIconShows()
         Dim frm As ProcessMan.Main = Harness.Main()
-        ' Mono leaves the window mapped and reads its state back from X later, so the state is
-        ' taken right after the form's own Shown handler.
-        Assert.Equal(FormWindowState.Minimized, StateWhenShown)
+        ' Another test may have opened the window from the tray, so this run is started afresh.
+        OnUI(Sub() frm.Close())
+        Assert.True(WaitFor(Function() frm.IsDisposed))
+        OnUI(Sub() ProcessMan.SQLLiteShared.PMDB.DisconnectFromDatabase())
+        frm = Harness.Main()
+        Pump(1000)
+        Assert.False(OnUI(Function() frm.Visible))
         Assert.True(OnUI(Function() frm.sysTray.Visible))
     End Sub
 
