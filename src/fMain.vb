@@ -107,11 +107,20 @@ Module NICMonitor
         convertToMBits
     End Enum
 
+    ''' <summary>
+    ''' The actions run on bgwNICTraffic's worker thread, where the default instance Main is a new
+    ''' form of that thread, so the open window is closed on its own thread, as a user's close is.
+    ''' </summary>
+    Private Sub CloseMainWindow()
+        Dim frmMain As Form = Application.OpenForms("Main")
+        frmMain.BeginInvoke(New MethodInvoker(AddressOf frmMain.Close))
+    End Sub
+
     Public Sub HibernateComputer()
         Try
             Application.SetSuspendState(PowerState.Hibernate, True, True)
 
-            Application.OpenForms("Main").BeginInvoke(New MethodInvoker(AddressOf Application.OpenForms("Main").Close))
+            CloseMainWindow()
         Catch ex As Exception
 
         End Try
@@ -121,7 +130,7 @@ Module NICMonitor
         Try
             Application.SetSuspendState(PowerState.Suspend, True, True)
 
-            Application.OpenForms("Main").BeginInvoke(New MethodInvoker(AddressOf Application.OpenForms("Main").Close))
+            CloseMainWindow()
         Catch ex As Exception
 
         End Try
@@ -131,7 +140,7 @@ Module NICMonitor
         Try
             Process.Start("shutdown", "-s -t 00")
 
-            Application.OpenForms("Main").BeginInvoke(New MethodInvoker(AddressOf Application.OpenForms("Main").Close))
+            CloseMainWindow()
         Catch ex As Exception
 
         End Try
@@ -141,7 +150,7 @@ Module NICMonitor
         Try
             Process.Start("shutdown", "-r -t 00")
 
-            Application.OpenForms("Main").BeginInvoke(New MethodInvoker(AddressOf Application.OpenForms("Main").Close))
+            CloseMainWindow()
         Catch ex As Exception
 
         End Try
@@ -151,7 +160,7 @@ Module NICMonitor
         Try
             Process.Start("shutdown", "-l -t 00")
 
-            Application.OpenForms("Main").BeginInvoke(New MethodInvoker(AddressOf Application.OpenForms("Main").Close))
+            CloseMainWindow()
         Catch ex As Exception
 
         End Try

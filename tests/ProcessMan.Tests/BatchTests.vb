@@ -77,9 +77,7 @@ Public Class BatchTests
             Assert.True(IsRunning(strOther))
             Assert.Empty(RecorderLog(strRecorder))
 
-            ' The next start of ProcessMan launches the marked program. Its connection ended with
-            ' the previous run.
-            OnUI(Sub() ProcessMan.SQLLiteShared.PMDB.DisconnectFromDatabase())
+            ' The next start of ProcessMan launches the marked program.
             Harness.Main()
             Assert.True(WaitFor(Function() RecorderLog(strRecorder).Length = 1))
         Finally

@@ -96,6 +96,7 @@ Friend Module Harness
     Public Function Main() As ProcessMan.Main
         Return OnUI(Function()
                         Dim app = ProcessMan.My.MyProject.Application
+                        Dim bolRestart As Boolean = bolStarted
                         If Not bolStarted Then
                             bolStarted = True
                             GetType(Microsoft.VisualBasic.ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(ProcessMan.Main).Assembly))
@@ -105,6 +106,8 @@ Friend Module Harness
                         ' form that -min has hidden in the tray is still running.
                         Dim frm As ProcessMan.Main = ProcessMan.My.MyProject.Forms.Main
                         If Not frm.IsHandleCreated Then
+                            ' The previous run's connection ended with it.
+                            If bolRestart Then ProcessMan.SQLLiteShared.PMDB.DisconnectFromDatabase()
                             frm.Show()
                         End If
                         Return frm

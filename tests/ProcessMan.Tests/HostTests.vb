@@ -39,7 +39,6 @@ Public Class HostTests
             Assert.False(OnUI(Function() frm.Visible))
 
             ProcessMan.My.Settings.ThresholdAction = 0
-            OnUI(Sub() ProcessMan.SQLLiteShared.PMDB.DisconnectFromDatabase())
             Harness.Main()
             Thread.Sleep(1500)
             intBefore = StubLog("shutdown").Length

@@ -29,7 +29,6 @@ Public Class StartTests
         ' Another test may have opened the window from the tray, so this run is started afresh.
         OnUI(Sub() frm.Close())
         Assert.True(WaitFor(Function() frm.IsDisposed))
-        OnUI(Sub() ProcessMan.SQLLiteShared.PMDB.DisconnectFromDatabase())
         frm = Harness.Main()
         Pump(1000)
         Assert.False(OnUI(Function() frm.Visible))
