@@ -30,6 +30,12 @@ Public Class Main
     ''' </summary>
     Private checkCount As Integer = 0
 
+    ''' <summary>
+    ''' The minute of the day (hour * 60 + minute) whose scheduled tasks CheckAllSchedules has
+    ''' flagged last.
+    ''' </summary>
+    Private intLastScheduleMinute As Integer = -1
+
     'Used for formatting text
     Private strFormat As String = "N2"
 
@@ -342,10 +348,10 @@ Public Class Main
 
         Try
 
-            ' Only a run that falls in second 0 flags the tasks for the current hour and minute,
-            ' which limits flagging to once per minute. A minute with no run in second 0 flags
-            ' nothing. A second run in the same second only sets the flag to 1 again.
-            If Second(Now) <> 0 Then Exit Sub
+            ' Only the first run in each minute flags the tasks for the current hour and minute,
+            ' whichever second it falls in, which limits flagging to once per minute.
+            If Hour(Now) * 60 + Minute(Now) = intLastScheduleMinute Then Exit Sub
+            intLastScheduleMinute = Hour(Now) * 60 + Minute(Now)
 
             strSQL = "UPDATE [ScheduledTasks] " &
                      "SET [ScheduledForTask]=1 " &
@@ -384,62 +390,66 @@ Public Class Main
             Do While i < rstData.Tables("theData").Rows.Count
                 rowData = rstData.Tables("theData").Rows(i)
 
-                strRestarts = "'" & rowData("LastUp") & "'"
-                strShutdowns = "'" & rowData("LastDown") & "'"
+                Try
 
-                Dim strCommandLine As String = ""
+                    strRestarts = "'" & rowData("LastUp") & "'"
+                    strShutdowns = "'" & rowData("LastDown") & "'"
 
-                ' A non-empty command line on the scheduled task overrides the program's own
-                ' Commands.
-                If rowData("CommandLine") <> "" Then
-                    strCommandLine = rowData("CommandLine")
-                Else
-                    strCommandLine = rowData("Commands")
-                End If
+                    Dim strCommandLine As String = ""
 
-                Select Case rowData("Task")
+                    ' A non-empty command line on the scheduled task overrides the program's own
+                    ' Commands.
+                    If rowData("CommandLine") <> "" Then
+                        strCommandLine = rowData("CommandLine")
+                    Else
+                        strCommandLine = rowData("Commands")
+                    End If
 
-                    Case 1  'Restart
+                    Select Case rowData("Task")
 
-                        bgwProcessSchedules.ReportProgress(0, "Restarting " & Common.getFileFromFullPath(rowData("Path")) & "...")
+                        Case 1  'Restart
 
-                        ' GracePeriod is stored in seconds, so 5 becomes 5000 ms here.
-                        ProcessManip.KillProcess(rowData("Path"), rowData("GracePeriod") * 1000, rowData("MatchWindowTitle"), rowData("WindowTitle"))
+                            bgwProcessSchedules.ReportProgress(0, "Restarting " & Common.getFileFromFullPath(rowData("Path")) & "...")
 
-                        System.Threading.Thread.Sleep(2000)
+                            ' GracePeriod is stored in seconds, so 5 becomes 5000 ms here.
+                            ProcessManip.KillProcess(rowData("Path"), rowData("GracePeriod") * 1000, rowData("MatchWindowTitle"), rowData("WindowTitle"))
 
-                        ProcessManip.StartProcess(rowData("Path"), strCommandLine, rowData("WindowState"), rowData("WindowMove"), rowData("WindowLeft"), rowData("WindowTop"), rowData("WindowWidth"), rowData("WindowHeight"), rowData("MatchWindowTitle"), rowData("WindowTitle"))
+                            System.Threading.Thread.Sleep(2000)
 
-                    Case 2  'Close
+                            ProcessManip.StartProcess(rowData("Path"), strCommandLine, rowData("WindowState"), rowData("WindowMove"), rowData("WindowLeft"), rowData("WindowTop"), rowData("WindowWidth"), rowData("WindowHeight"), rowData("MatchWindowTitle"), rowData("WindowTitle"))
 
-                        bgwProcessSchedules.ReportProgress(0, "Shutting down " & Common.getFileFromFullPath(rowData("Path")) & "...")
+                        Case 2  'Close
 
-                        ProcessManip.KillProcess(rowData("Path"), rowData("GracePeriod") * 1000, rowData("MatchWindowTitle"), rowData("WindowTitle"))
+                            bgwProcessSchedules.ReportProgress(0, "Shutting down " & Common.getFileFromFullPath(rowData("Path")) & "...")
 
-                    Case 3  'Launch
+                            ProcessManip.KillProcess(rowData("Path"), rowData("GracePeriod") * 1000, rowData("MatchWindowTitle"), rowData("WindowTitle"))
 
-                        bgwProcessSchedules.ReportProgress(0, "Starting  " & Common.getFileFromFullPath(rowData("Path")) & "...")
+                        Case 3  'Launch
 
-                        ProcessManip.StartProcess(rowData("Path"), strCommandLine, rowData("WindowState"), rowData("WindowMove"), rowData("WindowLeft"), rowData("WindowTop"), rowData("WindowWidth"), rowData("WindowHeight"), rowData("MatchWindowTitle"), rowData("WindowTitle"))
+                            bgwProcessSchedules.ReportProgress(0, "Starting  " & Common.getFileFromFullPath(rowData("Path")) & "...")
 
-                End Select
+                            ProcessManip.StartProcess(rowData("Path"), strCommandLine, rowData("WindowState"), rowData("WindowMove"), rowData("WindowLeft"), rowData("WindowTop"), rowData("WindowWidth"), rowData("WindowHeight"), rowData("MatchWindowTitle"), rowData("WindowTitle"))
 
-                ' Setting Status to "-" makes the next CheckProcesses see a change whatever the
-                ' program's state. That check then stamps LastUp or LastDown, and it will start an
-                ' auto-restart program that is not running.
-                strSQL = "UPDATE [Processes] SET [Status] = ""-"" WHERE [ID]=" & rowData("ID") & ""
-                PMDB.ExecuteSQL(strSQL, True)
+                    End Select
+
+                    ' Setting Status to "-" makes the next CheckProcesses see a change whatever the
+                    ' program's state. That check then stamps LastUp or LastDown, and it will start an
+                    ' auto-restart program that is not running.
+                    strSQL = "UPDATE [Processes] SET [Status] = ""-"" WHERE [ID]=" & rowData("ID") & ""
+                    PMDB.ExecuteSQL(strSQL, True)
+
+                    bgwProcessSchedules.ReportProgress(0, Common.getFileFromFullPath(rowData("Path")) + " task completed.")
+                Catch Excep As Exception
+                    bgwProcessSchedules.ReportProgress(0, "Error performing the task for " & Common.getFileFromFullPath(rowData("Path")) & ": " & Excep.Message)
+                End Try
 
                 ' ID1 is the ScheduledTasks ID. Filling a DataTable from SELECT * over the join
-                ' renames the second ID column this way. The flag is cleared only after the task
-                ' has run. If an exception ends the loop, the failing row and all later rows stay
-                ' flagged for the next run.
+                ' renames the second ID column this way. The flag is cleared once the task has run or
+                ' failed, so a failing task does not hold up the tasks after it.
                 strSQL = "UPDATE [ScheduledTasks] SET [ScheduledForTask]=0 WHERE [ID]= " & rowData("ID1") & ""
                 PMDB.ExecuteSQL(strSQL, True)
 
                 i = i + 1
-
-                bgwProcessSchedules.ReportProgress(0, Common.getFileFromFullPath(rowData("Path")) + " task completed.")
 
             Loop
 
@@ -495,52 +505,57 @@ Public Class Main
             Do While i < rstData.Tables("theData").Rows.Count
                 rowData = rstData.Tables("theData").Rows(i)
 
-                ' Single quotes are doubled because these values are written back as SQL string
-                ' literals.
-                strRestarts = "'" & Replace(rowData("LastUp") & "", "'", "''") & "'"
-                strShutdowns = "'" & Replace(rowData("LastDown") & "", "'", "''") & "'"
+                Try
+                    ' Single quotes are doubled because these values are written back as SQL string
+                    ' literals.
+                    strRestarts = "'" & Replace(rowData("LastUp") & "", "'", "''") & "'"
+                    strShutdowns = "'" & Replace(rowData("LastDown") & "", "'", "''") & "'"
 
-                strStatus = rowData("Status")
+                    strStatus = rowData("Status")
 
-                If ProcessManip.IsProcessRunning(rowData("Path"), rowData("MatchWindowTitle"), rowData("WindowTitle")) = True Then
-                    strNewStatus = "Running"
+                    If ProcessManip.IsProcessRunning(rowData("Path"), rowData("MatchWindowTitle"), rowData("WindowTitle")) = True Then
+                        strNewStatus = "Running"
 
-                    'Set window position
-                    If rowData("WindowMoveCheck") = "1" Then
-                        'Try to get window handle
-                        Dim prcWindow As IntPtr = ProcessManip.GetProcessHandle(rowData("Path"), rowData("MatchWindowTitle"), rowData("WindowTitle"))
-                        If prcWindow <> IntPtr.Zero Then
-                            WindowManip.SetWindowPosAndSize2(prcWindow, rowData("WindowLeft"), rowData("WindowTop"), rowData("WindowWidth"), rowData("WindowHeight"))
+                        'Set window position
+                        If rowData("WindowMoveCheck") = "1" Then
+                            'Try to get window handle
+                            Dim prcWindow As IntPtr = ProcessManip.GetProcessHandle(rowData("Path"), rowData("MatchWindowTitle"), rowData("WindowTitle"))
+                            If prcWindow <> IntPtr.Zero Then
+                                WindowManip.SetWindowPosAndSize2(prcWindow, rowData("WindowLeft"), rowData("WindowTop"), rowData("WindowWidth"), rowData("WindowHeight"))
+                            End If
+                        End If
+
+                        If strNewStatus <> strStatus Then
+                            strRestarts = "'" & Now() & "'"
+                        End If
+                    Else
+                        strNewStatus = "Not running"
+
+                        ' LastUp is cleared on the change to Not running, so only one of the two times
+                        ' describes the current state.
+                        If strNewStatus <> strStatus Then
+                            strShutdowns = "'" & Now() & "'"
+                            strRestarts = "''"
+
+                            ' A restart is tried only on the check where the status changes. It is not
+                            ' repeated on later checks while the program stays down. It is skipped
+                            ' while scheduled tasks run, so it does not start a program between the
+                            ' close and start of a scheduled restart.
+                            If rowData("AutoRestart") = "1" AndAlso bgwProcessSchedules.IsBusy = False Then
+
+                                ProcessManip.StartProcess(rowData("Path"), rowData("Commands"), rowData("WindowState"), rowData("WindowMove"), rowData("WindowLeft"), rowData("WindowTop"), rowData("WindowWidth"), rowData("WindowHeight"), rowData("MatchWindowTitle"), rowData("WindowTitle"))
+
+                            End If
                         End If
                     End If
 
-                    If strNewStatus <> strStatus Then
-                        strRestarts = "'" & Now() & "'"
-                    End If
-                Else
-                    strNewStatus = "Not running"
+                    strSQL = "UPDATE [Processes] SET [Status] = """ + strNewStatus + """, [LastUp] = " + strRestarts + ", [LastDown] = " + strShutdowns + " WHERE ([ID] = " & rowData("ID") & ")"
 
-                    ' LastUp is cleared on the change to Not running, so only one of the two times
-                    ' describes the current state.
-                    If strNewStatus <> strStatus Then
-                        strShutdowns = "'" & Now() & "'"
-                        strRestarts = "''"
-
-                        ' A restart is tried only on the check where the status changes. It is not
-                        ' repeated on later checks while the program stays down. It is skipped
-                        ' while scheduled tasks run, so it does not start a program between the
-                        ' close and start of a scheduled restart.
-                        If rowData("AutoRestart") = "1" AndAlso bgwProcessSchedules.IsBusy = False Then
-
-                            ProcessManip.StartProcess(rowData("Path"), rowData("Commands"), rowData("WindowState"), rowData("WindowMove"), rowData("WindowLeft"), rowData("WindowTop"), rowData("WindowWidth"), rowData("WindowHeight"), rowData("MatchWindowTitle"), rowData("WindowTitle"))
-
-                        End If
-                    End If
-                End If
-
-                strSQL = "UPDATE [Processes] SET [Status] = """ + strNewStatus + """, [LastUp] = " + strRestarts + ", [LastDown] = " + strShutdowns + " WHERE ([ID] = " & rowData("ID") & ")"
-
-                PMDB.ExecuteSQL(strSQL, True)
+                    PMDB.ExecuteSQL(strSQL, True)
+                Catch Excep As Exception
+                    ' A program whose row cannot be checked is skipped, so the programs after it are
+                    ' still checked.
+                End Try
 
                 i = i + 1
 
@@ -749,8 +764,8 @@ Public Class Main
 #Region "           Background workers"
 
     ''' <summary>
-    ''' The scheduler worker runs on every tick so it can catch second 0. Checks and scheduled tasks
-    ''' run together once the counter reaches AutoCheckSeconds.
+    ''' The scheduler worker runs on every tick so it flags each minute's tasks early in that
+    ''' minute. Checks and scheduled tasks run together once the counter reaches AutoCheckSeconds.
     ''' </summary>
     Private Sub timSecond_Tick(sender As Object, e As EventArgs) Handles timSecond.Tick
 

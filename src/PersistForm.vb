@@ -46,8 +46,9 @@ Public Class PersistForm
   Public Sub LoadSettings(Optional skipStateLoad As Boolean = True)
     On Error Resume Next
 
-    _formSizeLoad(_strForm)
+    ' The position is restored first, so that the size load's on-screen check also covers it.
     _formPositionLoad(_strForm)
+    _formSizeLoad(_strForm)
 
     If skipStateLoad = False Then _formStateLoad(_strForm)
 

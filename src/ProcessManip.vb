@@ -18,7 +18,7 @@ Module ProcessManip
     ''' </summary>
     Public Function monitorTimeNextUpdate(ByVal intHour As Integer, ByVal intMinute As Integer) As Date
         On Error Resume Next
-        Dim timeNow As Date = Format(Now(), "dd/MM/yyyy") & " " & intHour & ":" & intMinute
+        Dim timeNow As Date = Today.AddHours(intHour).AddMinutes(intMinute)
         If timeNow < Now() Then
             timeNow = DateAdd(DateInterval.Day, 1, timeNow)
         End If

@@ -144,9 +144,7 @@ Public Class ProgramDetail
                 ' GracePeriod must be within numCloseGrace's 1 to 10 range. A value outside it
                 ' throws and stops loading the remaining fields.
                 numCloseGrace.Value = CDec(drProducts("GracePeriod"))
-                ' CStr throws on a DBNull where ToString would give an empty string, so a null
-                ' Commands stops the load here.
-                txtCommands.Text = CStr(drProducts("Commands"))
+                txtCommands.Text = drProducts("Commands").ToString
                 ' The index maps onto the items Normal, Hidden, Minimized and Maximized. It must
                 ' be -1 to 3.
                 cboWindowState.SelectedIndex = CInt(drProducts("WindowState"))

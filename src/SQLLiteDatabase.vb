@@ -57,6 +57,9 @@ Public Class SQLLiteDatabase
             adoCommand.executeNonQuery()
             ExecuteSQL = True
         Catch ex As Exception
+            If displayErrorMessage = True Then
+                MsgBox("An error occurred executing the following SQL:" & vbNewLine & vbNewLine & strSQL & vbNewLine & vbNewLine & ex.Message, MsgBoxStyle.Exclamation)
+            End If
         Finally
             adoCommand = Nothing
         End Try
@@ -248,6 +251,7 @@ Public Class SQLLiteDatabase
             'Clean up
             adoAdapter = Nothing
             adoCommand = Nothing
+            LoadDataIntoList = True
 
         Catch ex As Exception
             adoAdapter = Nothing
@@ -666,17 +670,27 @@ Public Class SQLLiteDatabase
                                       Optional displayErrorMessage As Boolean = True) As Boolean
 
         Dim adoCommand = -1
+        Dim adoTransaction As SQLiteTransaction = Nothing
         Dim strSQL As String
 
         Call _connectDBObjects(adoCommand)
         Try
             EditFieldDataType = False
-            strSQL = "ALTER TABLE [" & theTableName & "] ALTER [" & theFieldName & "] " & theNewDataType & ""
+            ' SQLite cannot alter a column, so the data is copied into a new column of the new type
+            ' that then takes the old one's place, in one transaction.
+            strSQL = "ALTER TABLE [" & theTableName & "] ADD COLUMN [" & theFieldName & "_new] " & theNewDataType & "; " &
+                     "UPDATE [" & theTableName & "] SET [" & theFieldName & "_new] = [" & theFieldName & "]; " &
+                     "ALTER TABLE [" & theTableName & "] DROP COLUMN [" & theFieldName & "]; " &
+                     "ALTER TABLE [" & theTableName & "] RENAME COLUMN [" & theFieldName & "_new] TO [" & theFieldName & "]"
+            adoTransaction = dbCon.BeginTransaction()
+            adoCommand.Transaction = adoTransaction
             adoCommand.commandText = strSQL
             adoCommand.executeNonQuery()
+            adoTransaction.Commit()
             EditFieldDataType = True
             adoCommand = Nothing
         Catch ex As Exception
+            If adoTransaction IsNot Nothing Then adoTransaction.Rollback()
             adoCommand = Nothing
             If displayErrorMessage = True Then
                 MsgBox("An error occurred altering the field datatype for '" & theFieldName & "' to '" & theNewDataType & "':" & vbNewLine & vbNewLine & ex.Message, MsgBoxStyle.Exclamation)
@@ -729,7 +743,10 @@ Public Class SQLLiteDatabase
             If primaryKey = False Then
                 strSQL = "ALTER TABLE [" & theTableName & "] ADD [" & theFieldName & "] " & theDataType & ""
             Else
-                strSQL = "ALTER TABLE [" & theTableName & "] ADD [" & theFieldName & "] " & theDataType & " UNIQUE PRIMARY KEY"
+                ' SQLite cannot add a primary key or unique column to a table, so a unique index
+                ' keeps the new field's values unique.
+                strSQL = "ALTER TABLE [" & theTableName & "] ADD [" & theFieldName & "] " & theDataType & "; " &
+                         "CREATE UNIQUE INDEX [" & theTableName & "_" & theFieldName & "] ON [" & theTableName & "] ([" & theFieldName & "])"
             End If
 
             adoCommand.commandText = strSQL
@@ -786,7 +803,8 @@ Public Class SQLLiteDatabase
         Call _connectDBObjects(adoCommand)
         Try
             AddTable = False
-            strSQL = "CREATE TABLE [" & theTableName & "]"
+            ' SQLite needs at least one column: the ID primary key that every table here has.
+            strSQL = "CREATE TABLE [" & theTableName & "] ([ID] INTEGER PRIMARY KEY)"
             adoCommand.commandText = strSQL
             adoCommand.executeNonQuery()
             AddTable = True
@@ -834,9 +852,11 @@ Public Class SQLLiteDatabase
 
         Try
             Dim SizeBefore As String = convertBytes(FileLen(varDatabasePath))
-            ExecuteSQL("VACUUM", False)
+            ' ExecuteSQL reports a failed VACUUM itself.
+            If Not ExecuteSQL("VACUUM", displayMessageBoxes) Then Exit Function
             Dim SizeAfter As String = convertBytes(FileLen(varDatabasePath))
             If displayMessageBoxes Then MsgBox("Database successfully vacuumed." & vbNewLine & vbNewLine & "Original Size: " & SizeBefore & vbNewLine & "New Size: " & SizeAfter, MsgBoxStyle.Information)
+            CompactDatabase = True
         Catch ex As Exception
             If displayMessageBoxes Then MsgBox("Error compacting and repairing database: " & ex.Message, MsgBoxStyle.Exclamation)
         End Try

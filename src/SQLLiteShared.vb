@@ -106,8 +106,8 @@ Module SQLLiteShared
 
                         End If
 
-                        'Update existing data with defaults
-                        sqlString = "UPDATE [Processes] SET [WindowState] = 0"
+                        'Update existing data that has no value with defaults
+                        sqlString = "UPDATE [Processes] SET [WindowState] = 0 WHERE [WindowState] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
@@ -202,43 +202,43 @@ Module SQLLiteShared
 
                         End If
 
-                        'Update existing data with defaults
-                        sqlString = "UPDATE [Processes] SET [WindowLeft] = 0"
+                        'Update existing data that has no value with defaults
+                        sqlString = "UPDATE [Processes] SET [WindowLeft] = 0 WHERE [WindowLeft] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
                             errorMessage = errorMessage & vbCrLf & "Could not update existing data with defaults for 'WindowLeft'"
                         End If
 
-                        sqlString = "UPDATE [Processes] SET [WindowTop] = 0"
+                        sqlString = "UPDATE [Processes] SET [WindowTop] = 0 WHERE [WindowTop] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
                             errorMessage = errorMessage & vbCrLf & "Could not update existing data with defaults for 'WindowTop'"
                         End If
 
-                        sqlString = "UPDATE [Processes] SET [WindowWidth] = 0"
+                        sqlString = "UPDATE [Processes] SET [WindowWidth] = 0 WHERE [WindowWidth] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
                             errorMessage = errorMessage & vbCrLf & "Could not update existing data with defaults for 'WindowWidth'"
                         End If
 
-                        sqlString = "UPDATE [Processes] SET [WindowHeight] = 0"
+                        sqlString = "UPDATE [Processes] SET [WindowHeight] = 0 WHERE [WindowHeight] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
                             errorMessage = errorMessage & vbCrLf & "Could not update existing data with defaults for 'WindowHeight'"
                         End If
 
-                        sqlString = "UPDATE [Processes] SET [WindowMove] = 0"
+                        sqlString = "UPDATE [Processes] SET [WindowMove] = 0 WHERE [WindowMove] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
                             errorMessage = errorMessage & vbCrLf & "Could not update existing data with defaults for 'WindowMove'"
                         End If
 
-                        sqlString = "UPDATE [Processes] SET [WindowMoveCheck] = 0"
+                        sqlString = "UPDATE [Processes] SET [WindowMoveCheck] = 0 WHERE [WindowMoveCheck] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
@@ -282,15 +282,15 @@ Module SQLLiteShared
 
                         End If
 
-                        'Update existing data with defaults
-                        sqlString = "UPDATE [Processes] SET [LaunchOnStart] = 0"
+                        'Update existing data that has no value with defaults
+                        sqlString = "UPDATE [Processes] SET [LaunchOnStart] = 0 WHERE [LaunchOnStart] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
                             errorMessage = errorMessage & vbCrLf & "Could not update existing data with defaults for 'LaunchOnStart'"
                         End If
 
-                        sqlString = "UPDATE [Processes] SET [CloseOnClose] = 0"
+                        sqlString = "UPDATE [Processes] SET [CloseOnClose] = 0 WHERE [CloseOnClose] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
@@ -323,8 +323,8 @@ Module SQLLiteShared
 
                         End If
 
-                        'Update existing data with defaults
-                        sqlString = "UPDATE [ScheduledTasks] SET [CommandLine] = """""
+                        'Update existing data that has no value with defaults
+                        sqlString = "UPDATE [ScheduledTasks] SET [CommandLine] = """" WHERE [CommandLine] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
@@ -368,15 +368,15 @@ Module SQLLiteShared
 
                         End If
 
-                        'Update existing data with defaults
-                        sqlString = "UPDATE [Processes] SET [WindowTitle] = """""
+                        'Update existing data that has no value with defaults
+                        sqlString = "UPDATE [Processes] SET [WindowTitle] = """" WHERE [WindowTitle] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
                             errorMessage = errorMessage & vbCrLf & "Could not update existing data with defaults for 'WindowTitle'"
                         End If
 
-                        sqlString = "UPDATE [Processes] SET [MatchWindowTitle] = 0"
+                        sqlString = "UPDATE [Processes] SET [MatchWindowTitle] = 0 WHERE [MatchWindowTitle] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
@@ -434,7 +434,7 @@ Module SQLLiteShared
 
                         End If
 
-                        sqlString = "UPDATE [Processes] SET [Favourite] = 0"
+                        sqlString = "UPDATE [Processes] SET [Favourite] = 0 WHERE [Favourite] IS NULL"
 
                         If Not PMDB.ExecuteSQL(sqlString, False) Then
                             errorCount = errorCount + 1
@@ -461,8 +461,8 @@ Module SQLLiteShared
 
             Loop
 
-            ' This repeats the version write from Case Else. Its result decides the return value,
-            ' but a failure here shows nothing to the user.
+            ' This repeats the version write from Case Else. Its result decides the return value;
+            ' a failure here shows only ExecuteSQL's own error message.
             If errorCount = 0 Then
 
                 If dbChangeDatabaseVersion(progVersion) Then
@@ -487,8 +487,7 @@ Module SQLLiteShared
 
     ''' <summary>
     ''' This writes theVersion into the single-row Database table. It inserts the row when the table
-    ''' is empty and updates it otherwise. It returns False only when an exception is raised,
-    ''' because the results of ExecuteSQL are not checked.
+    ''' is empty and updates it otherwise. It returns False when the write fails.
     ''' </summary>
     Function dbChangeDatabaseVersion(theVersion As String) As Boolean
 
@@ -509,16 +508,14 @@ Module SQLLiteShared
                 ' '2.6''0'.
                 sqlString = "INSERT INTO [Database] VALUES (" & Chr(39) & Replace(theVersion, "'", "''") & Chr(39) & ");"
 
-                Call PMDB.ExecuteSQL(sqlString, True)
+                dbChangeDatabaseVersion = PMDB.ExecuteSQL(sqlString, True)
             Else
 
                 ' There is no WHERE clause, so every row in the table receives the version.
                 sqlString = "UPDATE [Database] SET [Version] = " & Chr(39) & Replace(theVersion, "'", "''") & Chr(39) & ";"
 
-                Call PMDB.ExecuteSQL(sqlString, True)
+                dbChangeDatabaseVersion = PMDB.ExecuteSQL(sqlString, True)
             End If
-
-            dbChangeDatabaseVersion = True
 
         Catch ex As Exception
             MsgBox("Error changing database version number: " & ex.Message, MsgBoxStyle.Exclamation, "dbChangeDatabaseVersion")
@@ -586,13 +583,14 @@ Module SQLLiteShared
     End Function
 
     ''' <summary>
-    ''' The month comes first, then the day, then a four-digit year, each part zero-padded. If
-    ''' formatting fails, the Date is converted to text with the current culture's format instead.
+    ''' The month comes first, then the day, then a four-digit year, each part zero-padded and
+    ''' parted by a slash whatever the culture's date separator. If formatting fails, the Date is
+    ''' converted to text with the current culture's format instead.
     ''' </summary>
     Public Function SQLDate(ByVal theDate As Date) As String
 
         Try
-            Return Format(theDate, "MM/dd/yyyy")
+            Return Format(theDate, "MM\/dd\/yyyy")
 
         Catch ex As Exception
             Return theDate

@@ -130,7 +130,9 @@ Public Class Settings
 
     Private Sub chkRunAtStartup_CheckedChanged(sender As Object, e As EventArgs) Handles chkRunAtStartup.CheckedChanged
         ' This acts at once, not on Save: ticking or unticking creates or deletes the startup task
-        ' even if the dialog is then closed with Close.
+        ' even if the dialog is then closed with Close. Showing the task's known state does not.
+        If chkRunAtStartup.Checked = bolRunAtStartup Then Exit Sub
+        bolRunAtStartup = chkRunAtStartup.Checked
         If chkRunAtStartup.Checked Then TaskScheduler.TaskSchedCreateStartupTask() Else TaskScheduler.TaskSchedDeleteTask(TaskScheduler.strTaskSchedRunAtStartupName)
     End Sub
 End Class

@@ -46,7 +46,7 @@ Public Class TaskDetail
                 chkEnabled.Checked = dr("Enabled")
                 numHour.Value = dr("Hour")
                 numMinute.Value = dr("Minute")
-                txtCommandLine.Text = dr("CommandLine")
+                txtCommandLine.Text = dr("CommandLine").ToString
                 Dim taskName As String = SQLLiteShared.PMDB.GetRecordStringFromID("Tasks", "ID", CInt(dr("Task")), "Name", True)
                 cboTask.SelectedIndex = SQLLiteShared.listFind(cboTask, taskName)
             End If
@@ -80,7 +80,7 @@ Public Class TaskDetail
 
             saveData = True
             ' recordSaved is set only after a successful write. A failed save of a new entry
-            ' therefore still brings up the discard prompt when butSave closes the form.
+            ' therefore still brings up the discard prompt when the form is closed.
             recordSaved = True
 
         Catch ex As Exception
@@ -130,8 +130,8 @@ Public Class TaskDetail
 
     ' Save data and close
     Private Sub butSave_Click(sender As Object, e As EventArgs) Handles butSave.Click
-        saveData()
-        Close()
+        ' A failed save keeps the dialog open, so the edits are not lost.
+        If saveData() Then Close()
     End Sub
 
     ' Close event

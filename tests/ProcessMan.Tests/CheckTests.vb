@@ -14,6 +14,8 @@ Public Class CheckTests
         Using proc As Process = Process.Start(strSleep, "300")
             Try
                 Thread.Sleep(300)
+                ' A program whose restart fails comes first and holds up none of the others.
+                AddProgram("broken", "/nowhere/broken", "[AutoRestart]=1, [Status]='Running', [WindowState]=NULL")
                 AddProgram("up", strSleep)
                 AddProgram("down", "/nowhere/gone")
                 AddProgram("restarted", strRecorder, "[AutoRestart]=1, [Status]='Running'")

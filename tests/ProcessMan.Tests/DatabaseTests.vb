@@ -17,6 +17,18 @@ Public Class DatabaseTests
             Assert.Contains("Database successfully vacuumed.", prompts.Single())
             Assert.Equal(2, Query(strDb, "SELECT * FROM Processes").Rows.Count)
 
+            ' A VACUUM that fails, here inside an open transaction, says why and no success.
+            prompts.Clear()
+            OnUI(Sub() ProcessMan.SQLLiteShared.PMDB.ExecuteSQL("BEGIN"))
+            Try
+                answering = Answer("OK", prompts)
+                BeginUI(Sub() frm.butVacuum.PerformClick())
+                answering.Join()
+            Finally
+                OnUI(Sub() ProcessMan.SQLLiteShared.PMDB.ExecuteSQL("COMMIT"))
+            End Try
+            Assert.Contains("cannot VACUUM from within a transaction", prompts.Single())
+
             Dim strCopy As String = Path.Combine(Path.GetTempPath(), "pm-backup-" & Guid.NewGuid().ToString("N") & ".db")
             answering = Answer("Save", strFileName:=strCopy)
             BeginUI(Sub() frm.butBackupDatabase.PerformClick())

@@ -87,6 +87,14 @@ Public Class ProgramTests
         Dismiss(frm, frm.butClose)
         Assert.Empty(RecorderLog(strRecorder))
 
+        ' A program with no command line at all still opens with all its other values.
+        SelectProgram(AddProgram("no commands", "/usr/bin/sleep", "[Commands]=NULL, [Favourite]=1"))
+        BeginUI(Sub() frmMain.mnuContextEdit.PerformClick())
+        frm = OpenForm(Of ProcessMan.ProgramDetail)()
+        Assert.True(OnUI(Function() frm.chkFavourite.Checked))
+        Dismiss(frm, frm.butClose)
+        SelectProgram(lngID)
+
         ' Double-click behaviour 1 starts the program.
         Try
             ProcessMan.My.Settings.DoubleClickBehavior = 1

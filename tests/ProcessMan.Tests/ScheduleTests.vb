@@ -66,6 +66,18 @@ Public Class ScheduleTests
         OnUI(Sub() frmMain.LoadProcessDataIntoListView())
         Dim dtNext As Date = Now.AddHours(1)
         Assert.StartsWith("Start: " & Format(dtNext, "h:mm tt") & " (", OnUI(Function() frmMain.lstProcesses.Items(0).SubItems(3).Text))
+
+        ' The time left is the same under a month-first culture.
+        Dim culture As Globalization.CultureInfo = OnUI(Function() Thread.CurrentThread.CurrentCulture)
+        Try
+            OnUI(Sub()
+                     Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+                     frmMain.LoadProcessDataIntoListView()
+                 End Sub)
+            Assert.Matches("\((59 mins, \d+ secs|1 hrs, 0 mins)\.\)$", OnUI(Function() frmMain.lstProcesses.Items(0).SubItems(3).Text))
+        Finally
+            OnUI(Sub() Thread.CurrentThread.CurrentCulture = culture)
+        End Try
     End Sub
 
     <Fact>
@@ -82,12 +94,18 @@ Public Class ScheduleTests
         AddTask(AddProgram("started", strRecorder, "[Commands]='own'"), 3, dtDue, strCommandLine:="from-task")
         AddTask(AddProgram("closed", strClosed), 2, dtDue)
         AddTask(AddProgram("restarted", strRestarted, "[Commands]='300'"), 1, dtDue)
+        ' A task that fails comes first and holds up none of the others.
+        Dim lngBroken As Long = AddProgram("broken", "/nowhere/broken", "[WindowState]=NULL")
+        AddTask(lngBroken, 3, dtDue)
         Try
             ProcessMan.My.Settings.AutoCheckSeconds = 1
+            ' The checks start only after second 0 of that minute has passed.
+            Thread.Sleep(New Date(dtDue.Year, dtDue.Month, dtDue.Day, dtDue.Hour, dtDue.Minute, 2) - Now)
             ProcessMan.My.Settings.AutoCheck = True
-            Assert.True(WaitFor(Function() RecorderLog(strRecorder).Length > 0 AndAlso procClosed.HasExited AndAlso procRestarted.HasExited AndAlso IsRunning(strRestarted), 90000))
+            Assert.True(WaitFor(Function() RecorderLog(strRecorder).Length > 0 AndAlso procClosed.HasExited AndAlso procRestarted.HasExited AndAlso IsRunning(strRestarted), 30000))
             Assert.EndsWith(" from-task", RecorderLog(strRecorder)(0))
             Assert.False(IsRunning(strClosed))
+            Assert.False(CBool(Tasks(lngBroken).Rows(0)("ScheduledForTask")))
         Finally
             ProcessMan.My.Settings.AutoCheck = False
             ProcessMan.My.Settings.AutoCheckSeconds = 10

@@ -29,10 +29,14 @@ Public Class StartTests
         ' Another test may have opened the window from the tray, so this run is started afresh.
         OnUI(Sub() frm.Close())
         Assert.True(WaitFor(Function() frm.IsDisposed))
+        ' A position saved off the screen is brought back onto it.
+        ProcessMan.My.Settings.Main_Left = 5000
+        ProcessMan.My.Settings.Main_Top = 5000
         frm = Harness.Main()
         Pump(1000)
         Assert.False(OnUI(Function() frm.Visible))
         Assert.True(OnUI(Function() frm.sysTray.Visible))
+        Assert.True(OnUI(Function() frm.Right <= Screen.PrimaryScreen.Bounds.Width AndAlso frm.Bottom <= Screen.PrimaryScreen.Bounds.Height))
     End Sub
 
     <Fact>

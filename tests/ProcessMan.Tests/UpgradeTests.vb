@@ -38,10 +38,13 @@ Public Class UpgradeTests
         Dim strBackup As String = Path.Combine(strHome, "ProcessMan", "ProcessMan Database Auto-Backup.db")
         Assert.DoesNotContain("Commands", Columns(strBackup, "Processes"))
 
-        ' A Database table with two rows is purged and upgraded again rather than hanging start-up.
+        ' A Database table with two rows is purged and upgraded again rather than hanging start-up,
+        ' and the steps run again keep the values the programs already have.
         Query(strDb, "INSERT INTO [Database] VALUES ('2.6.0.0')")
+        Query(strDb, "UPDATE Processes SET Favourite = 1, WindowLeft = 7")
         RunProgram(strHome, Function() Version(strDb) = "2.6.0.0")
         Assert.Equal("2.6.0.0", Version(strDb))
+        Assert.Equal({"True", "7"}, Query(strDb, "SELECT Favourite, WindowLeft FROM Processes").Rows(0).ItemArray.Select(Function(v) CStr(v)))
     End Sub
 
 End Class
