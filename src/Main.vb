@@ -350,8 +350,9 @@ Public Class Main
 
             ' Only the first run in each minute flags the tasks for the current hour and minute,
             ' whichever second it falls in, which limits flagging to once per minute.
-            If Hour(Now) * 60 + Minute(Now) = intLastScheduleMinute Then Exit Sub
-            intLastScheduleMinute = Hour(Now) * 60 + Minute(Now)
+            Dim intMinuteOfDay As Integer = Hour(Now) * 60 + Minute(Now)
+            If intMinuteOfDay = intLastScheduleMinute Then Exit Sub
+            intLastScheduleMinute = intMinuteOfDay
 
             strSQL = "UPDATE [ScheduledTasks] " &
                      "SET [ScheduledForTask]=1 " &
