@@ -72,7 +72,7 @@ Public Class ProgramDetail
             Dim idTask As Long = CInt(lstScheduledItems.SelectedItems(0).Tag)
 
             ' TaskDetail reads this global query, so it must be set before ShowDialog.
-            gblSQL = "SELECT * FROM [ScheduledTasks] WHERE [ID]=" & CStr(idTask)
+            gblSQL = "SELECT * FROM [ScheduledTasks] WHERE [ID]=" & idTask
 
             TaskDetail.ShowDialog()
         Catch ex As Exception
@@ -120,8 +120,8 @@ Public Class ProgramDetail
 
         Try
             Dim dsData As New DataSet
-            Dim dtProducts As DataTable
-            Dim drProducts As DataRow
+            Dim dtProgram As DataTable
+            Dim drProgram As DataRow
 
 
             bolFormIsLoaded = False
@@ -132,33 +132,33 @@ Public Class ProgramDetail
             ' Fields load only when exactly one row matches. Otherwise txtID stays empty and a
             ' later save fails at CInt(txtID.Text) with an error message.
             If dsData.Tables("theData").Rows.Count = 1 Then
-                dtProducts = dsData.Tables("theData")
-                drProducts = dtProducts.Rows(0)
+                dtProgram = dsData.Tables("theData")
+                drProgram = dtProgram.Rows(0)
 
 
-                txtID.Text = drProducts("ID").ToString
-                txtName.Text = drProducts("Name").ToString
-                txtPath.Text = drProducts("Path").ToString
-                chkEnabled.Checked = CBool(drProducts("Enabled"))
-                chkAutoRestart.Checked = CBool(drProducts("AutoRestart"))
+                txtID.Text = drProgram("ID").ToString
+                txtName.Text = drProgram("Name").ToString
+                txtPath.Text = drProgram("Path").ToString
+                chkEnabled.Checked = CBool(drProgram("Enabled"))
+                chkAutoRestart.Checked = CBool(drProgram("AutoRestart"))
                 ' GracePeriod must be within numCloseGrace's 1 to 10 range. A value outside it
                 ' throws and stops loading the remaining fields.
-                numCloseGrace.Value = CDec(drProducts("GracePeriod"))
-                txtCommands.Text = drProducts("Commands").ToString
+                numCloseGrace.Value = CDec(drProgram("GracePeriod"))
+                txtCommands.Text = drProgram("Commands").ToString
                 ' The index maps onto the items Normal, Hidden, Minimized and Maximized. It must
                 ' be -1 to 3.
-                cboWindowState.SelectedIndex = CInt(drProducts("WindowState"))
-                numWindowLeft.Value = CDec(drProducts("WindowLeft"))
-                numWindowTop.Value = CDec(drProducts("WindowTop"))
-                numWindowWidth.Value = CDec(drProducts("WindowWidth"))
-                numWindowHeight.Value = CDec(drProducts("WindowHeight"))
-                chkWindowMove.Checked = CBool(drProducts("WindowMove"))
-                chkWindowMoveCheck.Checked = CBool(drProducts("WindowMoveCheck"))
-                chkLaunchOnStart.Checked = CBool(drProducts("LaunchOnStart"))
-                chkCloseOnClose.Checked = CBool(drProducts("CloseOnClose"))
-                txtWindowTitle.Text = drProducts("WindowTitle").ToString
-                chkWindowTitle.Checked = CBool(drProducts("MatchWindowTitle"))
-                chkFavourite.Checked = CBool(drProducts("Favourite"))
+                cboWindowState.SelectedIndex = CInt(drProgram("WindowState"))
+                numWindowLeft.Value = CDec(drProgram("WindowLeft"))
+                numWindowTop.Value = CDec(drProgram("WindowTop"))
+                numWindowWidth.Value = CDec(drProgram("WindowWidth"))
+                numWindowHeight.Value = CDec(drProgram("WindowHeight"))
+                chkWindowMove.Checked = CBool(drProgram("WindowMove"))
+                chkWindowMoveCheck.Checked = CBool(drProgram("WindowMoveCheck"))
+                chkLaunchOnStart.Checked = CBool(drProgram("LaunchOnStart"))
+                chkCloseOnClose.Checked = CBool(drProgram("CloseOnClose"))
+                txtWindowTitle.Text = drProgram("WindowTitle").ToString
+                chkWindowTitle.Checked = CBool(drProgram("MatchWindowTitle"))
+                chkFavourite.Checked = CBool(drProgram("Favourite"))
 
 
                 LoadTaskData()
@@ -222,13 +222,13 @@ Public Class ProgramDetail
 
     End Function
 
-    Private Sub frmPrinter_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub ProgramDetail_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         ' After closing, this instance is disposed, so reopening the dialog needs a fresh
         ' instance.
         Me.Dispose()
     End Sub
 
-    Private Sub frmPrinter_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub ProgramDetail_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' With On Error Resume Next, a failed DELETE or list refresh is skipped silently and the
         ' form still closes.
         On Error Resume Next
@@ -261,7 +261,7 @@ Public Class ProgramDetail
         End If
     End Sub
 
-    Private Sub frmPrinter_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub ProgramDetail_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         loadData()
     End Sub
 

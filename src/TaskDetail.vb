@@ -23,8 +23,8 @@ Public Class TaskDetail
     ' Load combobox data
     Public Sub LoadComboLists()
         On Error Resume Next
-        Dim gblSQL As String = "SELECT [Name] FROM ([Tasks]) ORDER BY [Name]"
-        SQLLiteShared.PMDB.LoadDataIntoList(cboTask, gblSQL, True)
+        Dim strSQL As String = "SELECT [Name] FROM ([Tasks]) ORDER BY [Name]"
+        SQLLiteShared.PMDB.LoadDataIntoList(cboTask, strSQL, True)
     End Sub
 
     ' Load data
@@ -91,13 +91,13 @@ Public Class TaskDetail
     ' === Form control routines =================================================================
 
     ' Form closed
-    Private Sub frmPrinter_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub TaskDetail_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         MyBase.Dispose()
     End Sub
 
     ' If the user is closing a new task that has not been saved, ask them
     ' if they want to discard it
-    Private Sub frmPrinter_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub TaskDetail_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         On Error Resume Next
         If addRecord Then
             If Not recordSaved Then
@@ -121,7 +121,7 @@ Public Class TaskDetail
     End Sub
 
     ' When loading, fill the task list and load the record
-    Private Sub frmPrinter_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub TaskDetail_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The task list must be filled before loadData, which selects the saved task by name.
         LoadComboLists()
         loadData()
