@@ -96,7 +96,7 @@ Public Class Main
     ''' fixed tray items (Open, Refresh, Close), so dynamic entries always stay above a separator at
     ''' the top of the menu.
     ''' </summary>
-    Public Sub AddTrayContextMenuIten(ByVal strName As String, ByVal strLabel As String, Optional bolEnabled As Boolean = True)
+    Public Sub AddTrayContextMenuItem(ByVal strName As String, ByVal strLabel As String, Optional bolEnabled As Boolean = True)
         Dim mnuNewItem As New ToolStripMenuItem()
         Dim mnuSeparator As ToolStripSeparator
         Dim intAboveSeparator As Integer = 3
@@ -139,7 +139,7 @@ Public Class Main
 
     Public Sub TrayMenuDynamic_Click(ByVal sender As Object, ByVal e As EventArgs)
         ' The ID is whatever follows the 10-character "mnuDynamic" prefix set in
-        ' AddTrayContextMenuIten.
+        ' AddTrayContextMenuItem.
         Dim intID As Integer = sender.Name.Substring(10)
         Dim strPath, strCommandLine As String
         Dim intWindowState As Integer
@@ -340,7 +340,7 @@ Public Class Main
     End Sub
 
     ''' <summary>
-    ''' Only marks due tasks with ScheduledForTask=1. PerformScheduledRestarts acts on them later,
+    ''' Only marks due tasks with ScheduledForTask=1. PerformScheduledTasks acts on them later,
     ''' on the next check cycle, not at the exact minute.
     ''' </summary>
     Private Sub CheckAllSchedules()
@@ -369,15 +369,12 @@ Public Class Main
     ''' Carries out every flagged scheduled task: 1 restarts, 2 closes and 3 launches the program.
     ''' Any other task code only resets the status and the flag.
     ''' </summary>
-    Private Sub PerformScheduledRestarts()
+    Private Sub PerformScheduledTasks()
         Dim rstData As DataSet = New DataSet
         Dim rowData As System.Data.DataRow
         Dim i As Long = 0
 
         Dim strSQL As String
-
-        Dim strRestarts As String
-        Dim strShutdowns As String
 
         Try
 
@@ -392,9 +389,6 @@ Public Class Main
                 rowData = rstData.Tables("theData").Rows(i)
 
                 Try
-
-                    strRestarts = "'" & rowData("LastUp") & "'"
-                    strShutdowns = "'" & rowData("LastDown") & "'"
 
                     Dim strCommandLine As String = ""
 
@@ -490,10 +484,10 @@ Public Class Main
         Dim i As Long = 0
 
         Dim strSQL As String
-        Dim strNewStatus, strProgramName As String
+        Dim strNewStatus As String
 
-        Dim strRestarts As String
-        Dim strShutdowns As String
+        Dim strLastUp As String
+        Dim strLastDown As String
         Dim strStatus As String
 
         Try
@@ -509,8 +503,8 @@ Public Class Main
                 Try
                     ' Single quotes are doubled because these values are written back as SQL string
                     ' literals.
-                    strRestarts = "'" & Replace(rowData("LastUp") & "", "'", "''") & "'"
-                    strShutdowns = "'" & Replace(rowData("LastDown") & "", "'", "''") & "'"
+                    strLastUp = "'" & Replace(rowData("LastUp") & "", "'", "''") & "'"
+                    strLastDown = "'" & Replace(rowData("LastDown") & "", "'", "''") & "'"
 
                     strStatus = rowData("Status")
 
@@ -527,7 +521,7 @@ Public Class Main
                         End If
 
                         If strNewStatus <> strStatus Then
-                            strRestarts = "'" & Now() & "'"
+                            strLastUp = "'" & Now() & "'"
                         End If
                     Else
                         strNewStatus = "Not running"
@@ -535,8 +529,8 @@ Public Class Main
                         ' LastUp is cleared on the change to Not running, so only one of the two times
                         ' describes the current state.
                         If strNewStatus <> strStatus Then
-                            strShutdowns = "'" & Now() & "'"
-                            strRestarts = "''"
+                            strLastDown = "'" & Now() & "'"
+                            strLastUp = "''"
 
                             ' A restart is tried only on the check where the status changes. It is not
                             ' repeated on later checks while the program stays down. It is skipped
@@ -550,7 +544,7 @@ Public Class Main
                         End If
                     End If
 
-                    strSQL = "UPDATE [Processes] SET [Status] = """ + strNewStatus + """, [LastUp] = " + strRestarts + ", [LastDown] = " + strShutdowns + " WHERE ([ID] = " & rowData("ID") & ")"
+                    strSQL = "UPDATE [Processes] SET [Status] = """ + strNewStatus + """, [LastUp] = " + strLastUp + ", [LastDown] = " + strLastDown + " WHERE ([ID] = " & rowData("ID") & ")"
 
                     PMDB.ExecuteSQL(strSQL, True)
                 Catch Excep As Exception
@@ -688,11 +682,7 @@ Public Class Main
     ''' location events raised during loading are not saved.
     ''' </summary>
     Private Sub Main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim strVersion As String
-
-        strVersion = Common.ProgVersion(False)
-
-        Me.Text = "ProcessMan v" & strVersion
+        Me.Text = "ProcessMan v" & Common.ProgVersion(False)
 
         Common.progSettingsUpgrade()
 
@@ -839,7 +829,7 @@ Public Class Main
     Private Sub bgwProcessSchedules_DoWork(sender As Object, e As DoWorkEventArgs) Handles bgwProcessSchedules.DoWork
         Try
 
-            PerformScheduledRestarts()
+            PerformScheduledTasks()
 
         Catch Excep As Exception
 

@@ -596,9 +596,9 @@ Public Class PMData
                     ' Add to tray menu if applicable
                     If (.Rows(lngPos).Item("Favourite") = "1") Then
                         If (.Rows(lngPos).Item("Enabled") = "0") Then
-                            Main.AddTrayContextMenuIten(.Rows(lngPos).Item("ID"), .Rows(lngPos).Item("Name"), False)
+                            Main.AddTrayContextMenuItem(.Rows(lngPos).Item("ID"), .Rows(lngPos).Item("Name"), False)
                         Else
-                            Main.AddTrayContextMenuIten(.Rows(lngPos).Item("ID"), .Rows(lngPos).Item("Name"), True)
+                            Main.AddTrayContextMenuItem(.Rows(lngPos).Item("ID"), .Rows(lngPos).Item("Name"), True)
                         End If
                     End If
 
