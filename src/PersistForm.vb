@@ -5,7 +5,7 @@
 
 Public Class PersistForm
 
-  Private _strForm As Form
+  Private _frmForm As Form
 
   '    '''''''''''''''''''''''''''''''''''''''''
   '    '' Stores the current form.
@@ -13,11 +13,11 @@ Public Class PersistForm
 
   Public Property Form() As Form
     Get
-      Return _strForm
+      Return _frmForm
     End Get
 
     Set(value As Form)
-      _strForm = value
+      _frmForm = value
     End Set
 
   End Property
@@ -28,7 +28,7 @@ Public Class PersistForm
 
 
   Public Sub New(ByVal theForm As Form)
-    _strForm = theForm
+    _frmForm = theForm
   End Sub
 
 
@@ -40,17 +40,17 @@ Public Class PersistForm
 
   Public Sub LoadStateSetting()
     On Error Resume Next
-    _formStateLoad(_strForm, False)
+    _formStateLoad(_frmForm, False)
   End Sub
 
   Public Sub LoadSettings(Optional skipStateLoad As Boolean = True)
     On Error Resume Next
 
     ' The position is restored first, so that the size load's on-screen check also covers it.
-    _formPositionLoad(_strForm)
-    _formSizeLoad(_strForm)
+    _formPositionLoad(_frmForm)
+    _formSizeLoad(_frmForm)
 
-    If skipStateLoad = False Then _formStateLoad(_strForm)
+    If skipStateLoad = False Then _formStateLoad(_frmForm)
 
     _bolIsLoaded = True '// set global variable to indicate that loading is succession
 
@@ -66,9 +66,9 @@ Public Class PersistForm
 
     If _bolIsLoaded Then
 
-      _formPositionSave(_strForm)
-      _formSizeSave(_strForm)
-      _formStateSave(_strForm)
+      _formPositionSave(_frmForm)
+      _formSizeSave(_frmForm)
+      _formStateSave(_frmForm)
 
       If SaveSettingsToDisk Then
         My.Settings.Save()  ' I don't see why this needs to happen every time the for is closed
@@ -102,18 +102,18 @@ Public Class PersistForm
 
     Try
 
-      Dim intAnswer As Integer
+      Dim intWindowState As Integer
       If alwaysMinimise = True Then
-        intAnswer = 1
-        theForm.WindowState = intAnswer
+        intWindowState = FormWindowState.Minimized
+        theForm.WindowState = intWindowState
 
       Else
-        intAnswer = My.Settings(theForm.Name & "_WindowState")
-        theForm.WindowState = intAnswer
+        intWindowState = My.Settings(theForm.Name & "_WindowState")
+        theForm.WindowState = intWindowState
       End If
 
       'only minimise if access from tray
-      If intAnswer = 1 Then
+      If intWindowState = FormWindowState.Minimized Then
         theForm.Hide()
       End If
 
