@@ -2,13 +2,13 @@ Imports System.Windows.Forms
 
 Module ProcessManip
 
-    Public Function GetUpTime(ByVal strLastUp As DateTime) As String
+    Public Function GetUpTime(ByVal theLastUp As DateTime) As String
         Try
             ' The result looks like "3 Mar 2:05 PM (2 hrs, 5 mins)". The year is left out.
-            Return Format(strLastUp, "d MMM h:mm tt") & " (" & GetTimeSince(strLastUp) & ")"
+            Return Format(theLastUp, "d MMM h:mm tt") & " (" & GetTimeSince(theLastUp) & ")"
         Catch ex As Exception
             ' If formatting fails, this returns the date's default string form.
-            Return strLastUp
+            Return theLastUp
         End Try
     End Function
 
@@ -53,10 +53,9 @@ Module ProcessManip
     Public Function GetTimeSince(ByVal theDateTime As Date) As String
         On Error Resume Next
         Dim theTimeSince As String = ""
-        Dim intTypeOfTime = "s"
         ' The "s" interval counts whole seconds. The parts are typed Object, so the comparisons
         ' below are late-bound.
-        Dim intTime As Object = DateDiff(intTypeOfTime, theDateTime, Now())
+        Dim intTime As Object = DateDiff("s", theDateTime, Now())
         Dim int_year As Object = intTime \ (365 * 24 * 3600)
         intTime = intTime Mod (365 * 24 * 3600)
         Dim int_day As Object = intTime \ (24 * 3600)
@@ -119,7 +118,7 @@ Module ProcessManip
     Public Sub LoadRunningProcessesIntoListview(ByVal theListView As ListView)
         Dim selectedIndex As Integer
         Try
-            Dim inty As Long = 0
+            Dim lngCount As Long = 0
             Dim strTxt As String = ""
 
             ' selectedIndex stays 0 when nothing is selected, so the first row is selected after
@@ -131,18 +130,18 @@ Module ProcessManip
             theListView.BeginUpdate()
             theListView.Items.Clear()
             ' The array grows by one slot for each process that can be read.
-            Dim lvitms As ListViewItem() = New ListViewItem(inty) {}
+            Dim lvitms As ListViewItem() = New ListViewItem(lngCount) {}
             For Each proc As Process In Process.GetProcesses
                 ' Processes whose MainModule cannot be read, such as protected system processes,
                 ' throw here and are left out.
                 Try
                     strTxt = proc.MainModule.FileName.ToString()
-                    ReDim Preserve lvitms(inty)
-                    lvitms(inty) = New ListViewItem()
-                    lvitms(inty).Text = getFileFromFullPath(strTxt)
-                    lvitms(inty).SubItems.Add(proc.MainWindowTitle)
-                    lvitms(inty).SubItems.Add(strTxt)
-                    inty += 1
+                    ReDim Preserve lvitms(lngCount)
+                    lvitms(lngCount) = New ListViewItem()
+                    lvitms(lngCount).Text = getFileFromFullPath(strTxt)
+                    lvitms(lngCount).SubItems.Add(proc.MainWindowTitle)
+                    lvitms(lngCount).SubItems.Add(strTxt)
+                    lngCount += 1
                 Catch ex As Exception
                 End Try
             Next

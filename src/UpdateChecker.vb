@@ -20,13 +20,12 @@ Module UpdateChecker
 
     Public Function GetWebsiteVersion() As String
         Try
-            Dim strGetURL As String = LatestVersionInfoURL
             Dim wcGet As WebClient = New WebClient()
-            Dim srStream As StreamReader = New StreamReader(wcGet.OpenRead(strGetURL))
-            Dim strHomePage As String = Trim(srStream.ReadLine())
+            Dim srStream As StreamReader = New StreamReader(wcGet.OpenRead(LatestVersionInfoURL))
+            Dim strVersion As String = Trim(srStream.ReadLine())
             srStream.Close()
 
-            Return strHomePage
+            Return strVersion
 
         Catch ex As Exception
             Return "Error: " & ex.Message
