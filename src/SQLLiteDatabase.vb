@@ -870,15 +870,15 @@ Public Class SQLLiteDatabase
     Public Sub RestoreFromAutoBackup()
 
         Try
-            Dim dbPath As String = IO.Path.GetDirectoryName(varDatabasePath) & "\" & My.Application.Info.ProductName & " Database Auto-Backup.db"
+            Dim AutoBackupDBPath As String = IO.Path.GetDirectoryName(varDatabasePath) & "\" & My.Application.Info.ProductName & " Database Auto-Backup.db"
             Dim RestoreDBPath As String = Path.GetDirectoryName(varDatabasePath) & "\" & My.Application.Info.ProductName & " Database Restore Backup.db"
 
-            If IO.File.Exists(dbPath) Then
+            If IO.File.Exists(AutoBackupDBPath) Then
                 If IO.File.Exists(RestoreDBPath) Then Kill(RestoreDBPath)
                 IO.File.Copy(varDatabasePath, RestoreDBPath)
                 DisconnectFromDatabase()
                 Kill(varDatabasePath)
-                IO.File.Copy(dbPath, varDatabasePath)
+                IO.File.Copy(AutoBackupDBPath, varDatabasePath)
             Else
                 MsgBox("Database backup could not be located. Restore failed.", MsgBoxStyle.Exclamation, "dbRestoreFromAutoBackup")
             End If
