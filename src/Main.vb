@@ -349,14 +349,16 @@ Public Class Main
         Try
 
             ' Only the first run in each minute flags the tasks for the current hour and minute,
-            ' whichever second it falls in, which limits flagging to once per minute.
-            Dim intMinuteOfDay As Integer = Hour(Now) * 60 + Minute(Now)
+            ' whichever second it falls in, which limits flagging to once per minute. The time is
+            ' read once, so the minute remembered is the minute flagged.
+            Dim dtNow As Date = Now
+            Dim intMinuteOfDay As Integer = Hour(dtNow) * 60 + Minute(dtNow)
             If intMinuteOfDay = intLastScheduleMinute Then Exit Sub
             intLastScheduleMinute = intMinuteOfDay
 
             strSQL = "UPDATE [ScheduledTasks] " &
                      "SET [ScheduledForTask]=1 " &
-                     "WHERE (([ScheduledTasks].[Enabled]=1) AND (([ScheduledTasks].[Hour]=" & Hour(Now) & ") AND ([ScheduledTasks].[Minute]=" & Minute(Now) & ")))"
+                     "WHERE (([ScheduledTasks].[Enabled]=1) AND (([ScheduledTasks].[Hour]=" & Hour(dtNow) & ") AND ([ScheduledTasks].[Minute]=" & Minute(dtNow) & ")))"
 
             PMDB.ExecuteSQL(strSQL, True)
 
