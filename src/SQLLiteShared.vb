@@ -665,6 +665,7 @@ Module SQLLiteShared
                     If MsgBox("The database '" & My.Settings.Database & "' could not be found. Do you wish to create it?" & vbCrLf & vbCrLf & "If this is your first time running the program, click yes.", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = vbYes Then
 
                         'Create database
+                        Dim bolExisted As Boolean = System.IO.File.Exists(dbFilePath)
                         Call PMDB.CreateDatabase(dbFilePath)
 
                         'Set the database
@@ -675,7 +676,7 @@ Module SQLLiteShared
                         PMDB.DatabasePath = My.Settings.Database
                         Call PMDB.ConnectToDatabase("", True)
                         'Create tables
-                        Call PMDB.CreateDatabaseTables()
+                        If bolExisted = False Then Call PMDB.CreateDatabaseTables()
 
                         appConnectToDatabase = True
                     Else

@@ -60,6 +60,27 @@ Public Class StartTests
             Dim strDb As String = Path.Combine(strHome, "ProcessMan", "Data.db")
             Assert.Equal(strDb, ProcessMan.My.Settings.Database.Replace("\", "/"))
             Assert.Equal(3, Query(strDb, "SELECT * FROM Tasks").Rows.Count)
+
+            ' The default Data.db now exists and holds a program: Yes opens it as it is, with no
+            ' message but the question.
+            ProcessMan.SQLLiteShared.PMDB.DisconnectFromDatabase(False)
+            Query(strDb, "INSERT INTO Processes (ID, Name, Path) VALUES (1, 'kept', '/nowhere')")
+            ProcessMan.My.Settings.Database = Path.Combine(strHome, "gone.db")
+            prompts.Clear()
+            Dim errors As New List(Of String)
+            Dim bolDone As Boolean = False
+            Answer("Yes", prompts)
+            BeginUI(Sub()
+                        ProcessMan.SQLLiteShared.appConnectToDatabase()
+                        bolDone = True
+                    End Sub)
+            Do Until WaitFor(Function() bolDone, 1000)
+                Answer("OK", errors).Join()
+            Loop
+            Assert.Empty(errors)
+            Assert.Contains("gone.db' could not be found", prompts.Single())
+            Assert.Equal("kept", CStr(Query(strDb, "SELECT Name FROM Processes").Rows(0)(0)))
+            Assert.Equal(1, Query(strDb, "SELECT * FROM [Database]").Rows.Count)
         Finally
             ProcessMan.SQLLiteShared.PMDB.DisconnectFromDatabase(False)
             ProcessMan.SQLLiteShared.PMDB = oldDb
